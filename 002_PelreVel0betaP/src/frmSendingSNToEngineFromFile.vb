@@ -37,6 +37,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 #Region " Private data "
 
+#If BASE_STATE_MACHINE Then ' second copy of the enum; frmsendingsntoenginefromfile.6.vb holds the one the code uses
     'This enum defines the states used in my state machine
     Private Enum STATE_MACHINE
         ''' <summary>
@@ -57,6 +58,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
         DONE_STATE
     End Enum
+#End If
 
     ''' <summary>
     ''' Field initializers run before the constructor body, so this object exists before
