@@ -36,6 +36,8 @@ namespace FT_Prog
         {
             Chip_Details.Type = CHIP_TYPE;
             XML_Parse = ParseFT2232D;            
+            EEPROMSize = 128;
+            EEPROMType = EEPROM.TYPE_56;
         }
 
         /// <summary>

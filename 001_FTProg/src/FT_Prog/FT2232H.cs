@@ -53,6 +53,8 @@ namespace FT_Prog {
     /// </summary>
     public FT2232H() {
       Chip_Details.Type = "FT2232H";
+      EEPROMSize = 128;
+      EEPROMType = EEPROM.TYPE_56;
 
       DeviceConstructor();
 
@@ -80,7 +82,7 @@ namespace FT_Prog {
 
       // The device is read through NewFTDevice before DeviceConstructor runs. DeviceConstructor
       // sets UART and VCP true and all drives to 4mA after that read.
-      NewFTDevice(d2xx, locID, (ushort)EEPROM_SIZE_LOCATION);
+      NewFTDevice(d2xx, locID, EEPROM_SIZE_LOCATION);
 
       DeviceConstructor();
 

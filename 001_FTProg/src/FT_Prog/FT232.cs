@@ -12,6 +12,7 @@ namespace FT_Prog
         public FT232A()    // serialization requires default constructor
         {
             Chip_Details.Type = DEVICE_TYPE;
+            EEPROMSize = 0x40;
         }
 
         // constructor requires FTDevice object base plus extra chip details
@@ -163,6 +164,7 @@ namespace FT_Prog
         public FT232B()    // serialization requires default constructor
         {
             Chip_Details.Type = DEVICE_TYPE;
+            EEPROMSize = 0x40;
         }
 
         // constructor requires FTDevice object base plus extra chip details

@@ -159,6 +159,8 @@ namespace FT_Prog
         public FT232H()
 		{
 			Chip_Details.Type = "FT232H";
+			EEPROMSize = 128;
+			EEPROMType = EEPROM.TYPE_56;
 
 			// specific XML parser for this device (FT_EEPROM elements) 
 			XML_Parse = ParseFT232H;

@@ -20,6 +20,7 @@ namespace FT_Prog
             ResetCBUS();
             XML_Parse = ParseFT232R;
             ChecksumLocation = 0x3F;
+            EEPROMSize = 0x0050;
         }
 
         /// <summary>

@@ -26,6 +26,7 @@ namespace FT_Prog
 			XML_Parse = this.ParseFT245R;
 			// Default value for a FT245R
 			this.ChecksumLocation = 0x3F;
+			this.EEPROMSize = 80;
 		}
 
 		/// <summary>

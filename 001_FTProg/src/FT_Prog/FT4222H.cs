@@ -23,6 +23,8 @@ namespace FT_Prog
         public FT4222H()
         {
             this.Chip_Details.Type = "FT4222H";
+            EEPROMSize = 64;
+            ChecksumLocation = 63;
             DeviceConstructor();
             XML_Parse = new VerifyXML(ParseFT4222H);
         }

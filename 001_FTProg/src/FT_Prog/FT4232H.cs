@@ -97,6 +97,8 @@ namespace FT_Prog
         public FT4232H()
         {
             Chip_Details.Type = "FT4232H";
+            EEPROMSize = 128;
+            EEPROMType = EEPROM.TYPE_56;
             DeviceConstructor();
             this.XML_Parse = new VerifyXML(this.ParseFT4232H);
         }
@@ -924,6 +926,7 @@ namespace FT_Prog
             // Word 0x0C holds the EEPROM type. EEPROM_SIZE_LOCATION names this same position when
             // a device is opened.
             data[0x0C] = (ushort)EEPROMType;
+            ChecksumLocation = EEPROMSize - 1;
             CalculateChecksum(data);
             return data;
         }

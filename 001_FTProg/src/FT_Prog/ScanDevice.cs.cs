@@ -15,6 +15,14 @@ namespace FT_Prog
         FTDI d2xx = new FTDI();
 
         /// <summary>
+        /// Result of ProgramDevice that means the device was programmed.
+        /// </summary>
+        public enum ReprogrammingStatus
+        {
+            FT_Success = 0
+        }
+
+        /// <summary>
         /// Scans for FTDI USB devices that are connected to the PC
         /// </summary>
         public uint ScanForDevices(ref List<FTDevice> deviceList, FTDIreprogrammer.UpdateReadProgressDelegate status)
@@ -116,14 +124,13 @@ namespace FT_Prog
                         deviceList.Last().USB_String_Descriptors.SerialNumber_AutoGenerate = true;
                         deviceList.Last().DeviceData = deviceData;
                         deviceList.Last().isTemplate = false;
-                        // Counts only devices whose EEPROM was read, so it can be smaller than the
-                        // number of entries added to deviceList.
+                        // Counts only devices whose EEPROM was read.
                         scanResult++;
                     }
                     else
                     {
                         // remove and invalid ones                        
-                        deviceList.RemoveAt(devIndex);                        
+                        deviceList.RemoveAll(d => d.LocationID == devInfoNodes[devIndex].LocId);                        
                     }
                 }                                
             }
