@@ -76,12 +76,14 @@ Public Class frmSendingCodeToTIU
         Dim address As Integer
 
         m_SRecordFileAccess.ConvertFile(FileName)
+        If m_SRecordFileAccess.m_startAddress + m_SRecordFileAccess.m_fileMemorySize - 1 > END_ADDRESS Then
+            Throw New ApplicationException("Application Error #2 - LoadCodeFile()" & vbCrLf & "The code reaches past address " & Hex(END_ADDRESS) & ".")
+        End If
         For address = 0 To END_ADDRESS
-            If 2 * address + 1 < m_SRecordFileAccess.m_byteCharArray.Length Then
-                m_codeData(address) = Convert.ToByte(m_SRecordFileAccess.m_byteCharArray(2 * address) & m_SRecordFileAccess.m_byteCharArray(2 * address + 1), 16)
-            Else
-                m_codeData(address) = &HFF
-            End If
+            m_codeData(address) = &HFF
+        Next
+        For address = m_SRecordFileAccess.m_startAddress To m_SRecordFileAccess.m_startAddress + m_SRecordFileAccess.m_fileMemorySize - 1
+            m_codeData(address) = Convert.ToByte(New String(m_SRecordFileAccess.m_byteCharArray, 2 * address, 2), 16)
         Next
 
         m_blockAddresses.Clear()
