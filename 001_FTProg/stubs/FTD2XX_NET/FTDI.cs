@@ -10,6 +10,8 @@
 //     eeprom                       the EEPROM words in hex from word 0 follow, up to the end;
 //     4000 0403 6001 ...           missing words read as FFFF (blank)
 //
+// The driver lists the chips in order of location id, one node per interface (a two-port chip
+// gets "<description> A" and "<description> B" at location and location + 1).
 // Addresses wrap at the EEPROM size, as on a serial EEPROM. Writes, erase, latency and vendor
 // command data (lines "vendor <request> <hex bytes>") are saved back to the chip's file, so what
 // one run writes the next run reads. No folder, or an empty one, means no devices.
@@ -183,7 +185,7 @@ namespace FTD2XX_NET
             string dir = Environment.GetEnvironmentVariable(SimDirVariable);
             if (string.IsNullOrEmpty(dir) || !Directory.Exists(dir))
                 return new List<Chip>();
-            return Directory.GetFiles(dir, "*.txt").OrderBy(f => f, StringComparer.Ordinal).Select(f => new Chip(f)).ToList();
+            return Directory.GetFiles(dir, "*.txt").Select(f => new Chip(f)).OrderBy(c => c.Location).ToList();
         }
 
         /// <summary>One simulated chip, loaded from and saved to its text file.</summary>
