@@ -50,9 +50,9 @@ Public Class class_EngineSerialPort
     Public ReadOnly m_EIS_TPL_ENGINE_DATA As Integer = &H1001
     Public ReadOnly m_EIS_TPL_DSP As Integer = &H2002
     Public ReadOnly m_EIS_TPL_FPGA As Integer = &H2003
-    Public ReadOnly m_EIS_TPL_BOILER_FW As Integer = &H2004
-    Public ReadOnly m_EIS_TPL_DCC_CV As Integer = &H2005
-    Public ReadOnly m_EIS_TPL_HARDWARE As Integer = &H2006
+    Public ReadOnly m_EIS_TPL_BOILER_FW As Integer = &H2001
+    Public ReadOnly m_EIS_TPL_DCC_CV As Integer = &H2004
+    Public ReadOnly m_EIS_TPL_HARDWARE As Integer = &H2005
     ' Values read from the EIS block, as hex text without leading zeros.
     Public m_EISDSPAddress As String = Nothing
     Public m_EISDSPMaxLength As String = Nothing
