@@ -418,7 +418,7 @@ Partial Class mdiLoaderParent
         '
         'DealerImageList
         '
-        Me.DealerImageList.ImageStream = CType(resources.GetObject("DealerImageList.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        SetImageStream(Me.DealerImageList, resources.GetObject("DealerImageList.ImageStream"), 2)
         Me.DealerImageList.TransparentColor = System.Drawing.Color.Transparent
         Me.DealerImageList.Images.SetKeyName(0, "dcsDealerNotLoggedIn.ICO")
         Me.DealerImageList.Images.SetKeyName(1, "dcsDealerLoggedIn.ICO")
@@ -687,7 +687,7 @@ Partial Class mdiLoaderParent
         '
         'Icon32x32ImageList
         '
-        Me.Icon32x32ImageList.ImageStream = CType(resources.GetObject("Icon32x32ImageList.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        SetImageStream(Me.Icon32x32ImageList, resources.GetObject("Icon32x32ImageList.ImageStream"), 20)
         Me.Icon32x32ImageList.TransparentColor = System.Drawing.Color.Transparent
         Me.Icon32x32ImageList.Images.SetKeyName(0, "dcsSendSoundToEngine.ico")
         Me.Icon32x32ImageList.Images.SetKeyName(1, "dcsGetSoundFromEngine.ico")

@@ -1,0 +1,39 @@
+#!/bin/bash
+# Builds the loader and 001_FTProg's console tool, lays out what the installer would, then starts
+# the loader: on $DISPLAY when set, else under Xvfb (xvfb-run).
+#   bash start.sh               the plain edition
+#   bash start.sh dealer        DealerVersion on (ASC/Dealer menu and tool strip)
+#   bash start.sh production    ProductionVersion on (Production menu and tool strip)
+#   bash start.sh dealer production   both
+set -e
+cd "$(dirname "$0")"
+command -v zip >/dev/null || { apt-get update -q && apt-get install -y -q zip; }
+
+dotnet build ../001_FTProg/src/FT_Prog_CmdLine/FT_Prog_CmdLine.csproj -c Release -nologo -v q
+dotnet build src/PelreVel0betaP.vbproj -c Release -nologo -v q
+bin=$PWD/src/bin/Release/net48
+tool=$PWD/../001_FTProg/src/FT_Prog_CmdLine/bin/Release/net48
+
+# The installer's layout. The program runs in its own folder; under Mono a path with backslashes,
+# such as C:\WINDOWS\melmeza_exes\FT_Prog-CmdLine.zip, is one file name in the working folder.
+stage=$(mktemp -d)
+cp "$tool/FT_PROG-CmdLine.exe" "$stage/FT_Prog-CmdLine.exe"
+cp "$tool/FT_PROG-CmdLine.exe.config" "$stage/FT_Prog-CmdLine.exe.config"
+cp "$tool"/*.dll "$stage/"
+rm -f "$bin/C:\\WINDOWS\\melmeza_exes\\FT_Prog-CmdLine.zip"
+(cd "$stage" && zip -q -j "$bin/C:\\WINDOWS\\melmeza_exes\\FT_Prog-CmdLine.zip" *)
+rm -rf "$stage"
+
+# The editions are application-scoped settings: they are set in the program's .config.
+for s in DealerVersion ProductionVersion; do
+  v=False
+  for a in "$@"; do [ "${s,,}" = "${a,,}version" ] && v=True; done
+  sed -i "/<setting name=\"$s\"/{n;s|<value>.*</value>|<value>$v</value>|}" "$bin/PelreVel0betaP.exe.config"
+done
+
+cd "$bin"
+if [ -n "$DISPLAY" ]; then
+  mono PelreVel0betaP.exe
+else
+  xvfb-run -a -s "-screen 0 1280x1024x24" mono PelreVel0betaP.exe
+fi
