@@ -24,6 +24,15 @@ rm -f "$bin/C:\\WINDOWS\\melmeza_exes\\FT_Prog-CmdLine.zip"
 (cd "$stage" && zip -q -j "$bin/C:\\WINDOWS\\melmeza_exes\\FT_Prog-CmdLine.zip" *)
 rm -rf "$stage"
 
+# "Send Code to DCS Commander" starts C:\windows\melmeza_exes\DCZU Boot Strap Loader.exe: Mono finds
+# that literal name in the working folder, then runs the file at the same path with "/" separators.
+# Both hold the loader's stand-in (stubs/DCZULoader).
+dotnet build stubs/DCZULoader/DCZULoader.vbproj -c Release -nologo -v q
+mkdir -p "$bin/C:/windows/melmeza_exes"
+for f in "$bin/C:/windows/melmeza_exes/DCZU Boot Strap Loader.exe" "$bin/C:\\windows\\melmeza_exes\\DCZU Boot Strap Loader.exe"; do
+  cp stubs/DCZULoader/bin/Release/net48/DCZULoader.exe "$f" && chmod +x "$f"
+done
+
 # The editions are application-scoped settings: they are set in the program's .config.
 for s in DealerVersion ProductionVersion; do
   v=False
