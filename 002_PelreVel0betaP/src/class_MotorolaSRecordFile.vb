@@ -1,12 +1,12 @@
 Public Class class_MotorolaSRecordFile
 
-    ' Tuple codes, as the engine's EIS names its areas. The S0 header record of a code file carries
-    ' one of them in its first two data bytes (high byte first), telling which area the file is for.
-    Public m_EIS_TPL_BOILER_FW As Integer = &H1
-    Public m_EIS_TPL_DSP As Integer = &H2
-    Public m_EIS_TPL_FPGA As Integer = &H3
-    Public m_EIS_TPL_DCC_CV As Integer = &H4
-    Public m_EIS_TPL_HARDWARE As Integer = &H5
+    ' Tuple codes of the code files. The S0 header record of a code file carries one of them in its
+    ' first two data bytes (high byte first), telling which EIS area the file is for.
+    Public ReadOnly m_EIS_TPL_BOILER_FW As Integer = &H1
+    Public ReadOnly m_EIS_TPL_DSP As Integer = &H2
+    Public ReadOnly m_EIS_TPL_FPGA As Integer = &H3
+    Public ReadOnly m_EIS_TPL_DCC_CV As Integer = &H4
+    Public ReadOnly m_EIS_TPL_HARDWARE As Integer = &H5
 
     Public m_tupleCode As Integer = -1           'the tuple code read from the S0 header, -1 when none
     Public m_startAddress As Integer = 0         'the lowest address holding data

@@ -126,7 +126,7 @@ Public Class mdiLoaderParent
 
         ' Clearing the dealer number on exit means the next start opens logged out.
         My.Settings.DealerNumber = ""
-        Application.Exit()
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit() ' Mono raises FormClosing again from Exit
 
     End Sub
     ''' <summary>
