@@ -39,6 +39,7 @@ namespace FT_Prog
             this.scanToolStripMenuItem = new ToolStripMenuItem();
             this.applyTemplateToolStripMenuItem = new ToolStripMenuItem();
             this.programDevicesToolStripMenuItem = new ToolStripMenuItem();
+            this.noTemplateToolStripMenuItem = new ToolStripMenuItem();
             this.statusStrip1 = new StatusStrip();
             this.lblStatus = new ToolStripStatusLabel();
             this.progressBar = new ToolStripProgressBar();
@@ -320,7 +321,6 @@ namespace FT_Prog
             this.cb_FT4222_SlaveSelectSuspend = new ComboBox();
             this.label89 = new Label();
             this.chb_FT4222_SSPullDown = new CheckBox();
-            this.label90 = new Label();
             this.chb_FT4222_SSSlew = new CheckBox();
             this.p_FT4222H_GPIO = new Panel();
             this.label91 = new Label();
@@ -464,6 +464,8 @@ namespace FT_Prog
             // 
             // applyTemplateToolStripMenuItem
             // 
+            this.applyTemplateToolStripMenuItem.DropDownItems.AddRange(new ToolStripItem[] {
+            this.noTemplateToolStripMenuItem});
             this.applyTemplateToolStripMenuItem.Name = "applyTemplateToolStripMenuItem";
             this.applyTemplateToolStripMenuItem.Text = "&Apply Template";
             this.applyTemplateToolStripMenuItem.DropDownOpening += new EventHandler(this.applyTemplateToolStripMenuItem_DropDownOpening);
@@ -474,6 +476,12 @@ namespace FT_Prog
             this.programDevicesToolStripMenuItem.ShortcutKeys = ((Keys)((Keys.Control | Keys.P)));
             this.programDevicesToolStripMenuItem.Text = "P&rogram Devices...";
             this.programDevicesToolStripMenuItem.Click += new EventHandler(this.programDevicesToolStripMenuItem_Click);
+            // 
+            // noTemplateToolStripMenuItem
+            // 
+            this.noTemplateToolStripMenuItem.Enabled = false;
+            this.noTemplateToolStripMenuItem.Name = "noTemplateToolStripMenuItem";
+            this.noTemplateToolStripMenuItem.Text = "(no template of this chip type)";
             // 
             // toolStripSeparator1
             // 
@@ -3331,7 +3339,6 @@ namespace FT_Prog
             this.p_FT4222H_QSPI.Controls.Add(this.label89);
             this.p_FT4222H_QSPI.Controls.Add(this.cb_FT4222_SlaveSelectSuspend);
             this.p_FT4222H_QSPI.Controls.Add(this.chb_FT4222_SSPullDown);
-            this.p_FT4222H_QSPI.Controls.Add(this.label90);
             this.p_FT4222H_QSPI.Controls.Add(this.chb_FT4222_SSSlew);
             this.p_FT4222H_QSPI.Dock = DockStyle.Fill;
             this.p_FT4222H_QSPI.Location = new Point(0, 0);
@@ -3566,13 +3573,6 @@ namespace FT_Prog
             this.chb_FT4222_SSPullDown.Text = "SS Pull Down";
             this.chb_FT4222_SSPullDown.UseVisualStyleBackColor = true;
             this.chb_FT4222_SSPullDown.CheckedChanged += new EventHandler(this.setting_Changed);
-            // 
-            // label90
-            // 
-            this.label90.Location = new Point(14, 257);
-            this.label90.Name = "label90";
-            this.label90.Size = new Size(540, 17);
-            this.label90.Text = "";
             // 
             // chb_FT4222_SSSlew
             // 
@@ -4169,6 +4169,7 @@ namespace FT_Prog
         private ToolStripMenuItem scanToolStripMenuItem;
         private ToolStripMenuItem applyTemplateToolStripMenuItem;
         private ToolStripMenuItem programDevicesToolStripMenuItem;
+        private ToolStripMenuItem noTemplateToolStripMenuItem;
         private StatusStrip statusStrip1;
         private ToolStripStatusLabel lblStatus;
         private ToolStripProgressBar progressBar;
@@ -4450,7 +4451,6 @@ namespace FT_Prog
         internal ComboBox cb_FT4222_SlaveSelectSuspend;
         private Label label89;
         internal CheckBox chb_FT4222_SSPullDown;
-        private Label label90;
         internal CheckBox chb_FT4222_SSSlew;
         internal Panel p_FT4222H_GPIO;
         private Label label91;

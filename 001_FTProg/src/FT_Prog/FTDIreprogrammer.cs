@@ -131,6 +131,7 @@ namespace FT_Prog
                 return false;
             }
             ft.DeviceTitle = "Template: " + Path.GetFileName(path);
+            lblStatus.Text = "Opened " + path;
             deviceList.Add(ft);
             treeView.Nodes.Add(deviceNode(ft));
             treeView.SelectedNode = treeView.Nodes[treeView.Nodes.Count - 1];
@@ -184,7 +185,7 @@ namespace FT_Prog
                 }
             }
             if (applyTemplateToolStripMenuItem.DropDownItems.Count == 0)
-                applyTemplateToolStripMenuItem.DropDownItems.Add("(no template of this chip type)").Enabled = false;
+                applyTemplateToolStripMenuItem.DropDownItems.Add(noTemplateToolStripMenuItem);
         }
 
         private void applyTemplateItem_Click(object sender, EventArgs e)
