@@ -15,7 +15,7 @@ Partial Class frmSendingCodeToRemote
         '
         'lblInstructions
         '
-        Me.lblInstructions.Text = "Close ALL other programs running on the PC, plug the Remote tether cable into the TIU Remote Jack," & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "turn the remote ON and press START."
+        Me.lblInstructions.Text = "Close ALL other programs running on the PC, plug the Remote tether cable into the TIU Remote Jack, turn the remote ON and press START."
         '
         'frmSendingCodeToRemote
         '

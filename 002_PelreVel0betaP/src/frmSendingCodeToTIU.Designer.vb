@@ -52,7 +52,7 @@ Partial Class frmSendingCodeToTIU
         Me.lblInstructions.Name = "lblInstructions"
         Me.lblInstructions.Size = New System.Drawing.Size(470, 40)
         Me.lblInstructions.TabIndex = 1
-        Me.lblInstructions.Text = "Close ALL other programs running on the PC, connect the TIU to the PC's serial port," & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "apply power and press START."
+        Me.lblInstructions.Text = "Close ALL other programs running on the PC, connect the TIU to the PC's serial port, apply power and press START."
         '
         'lblFileName
         '
