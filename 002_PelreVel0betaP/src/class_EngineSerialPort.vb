@@ -102,11 +102,12 @@ Public Class class_EngineSerialPort
 #Region " Line exchange "
     ''' <summary>
     ''' Sends one command line and returns the unit's answer line, trimmed. Anything still waiting
-    ''' is dropped first so the answer belongs to this command. A missing answer throws a
+    ''' is dropped first (DiscardInBuffer: under Mono ReadExisting waits ReadTimeout when
+    ''' nothing is waiting) so the answer belongs to this command. A missing answer throws a
     ''' TimeoutException.
     ''' </summary>
     Private Function Exchange(ByVal command As String) As String
-        m_comPort.ReadExisting()
+        m_comPort.DiscardInBuffer()
         m_comPort.Write(command & vbCr)
         Return m_comPort.ReadLine.Trim
     End Function
