@@ -720,7 +720,7 @@ Public Class frmSendingSoundToEngine
                     m_EngineSerialPortAccess.CalculateChecksumData(m_MELMEZASoundFileAccess.m_dataCharSet)
                     m_errorMsg = ""
                     m_stateRetryCount = 3
-                    m_PresentState = STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
+                    m_PresentState = If(m_EngineSerialPortAccess.m_PS3, STATE_MACHINE.READ_BOILER_EIS_FIELD_STATE, STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE)
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg _
                                  & vbCrLf & "Retry count of : " & m_stateRetryCount.ToString _

@@ -112,7 +112,7 @@ Public Class EngineJobsTests
             form.dlgOpenSoundFile.FileName = file
             Dim driver As New FormDriver
             Assert.True(driver.Run(Start(form, "LOAD_FILE_STATE"), 300))
-            Assert.False(driver.Saw("Error"))
+            Assert.False(driver.Saw("Error"), String.Join(" | ", driver.Messages))
             Dim flash() As Byte = unit.Memory
             Assert.Equal(sound.Skip(&H8000).Take(&H37E00), flash.Skip(&H8000).Take(&H37E00))
             Assert.Equal(sound.Take(&H1F00), flash.Take(&H1F00))
@@ -148,7 +148,7 @@ Public Class EngineJobsTests
         form.GetType.GetField("m_DSPPowerOnWaitMsec", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, 1000)
         Dim driver As New FormDriver
         Assert.True(driver.Run(Start(form, "LOAD_FILE_LIST_STATE"), 300))
-        Assert.False(driver.Saw("Error"))
+        Assert.False(driver.Saw("Error"), String.Join(" | ", driver.Messages))
     End Sub
 
     <Fact>
