@@ -40,6 +40,22 @@ for s in DealerVersion ProductionVersion; do
   sed -i "/<setting name=\"$s\"/{n;s|<value>.*</value>|<value>$v</value>|}" "$bin/PelreVel0betaP.exe.config"
 done
 
+# The TIU stand-in (stubs/TIUStandIn: the interface unit with one engine behind it) on a
+# pseudo-terminal linked as /dev/ttyS<N>, and the library that lets Mono's SerialPort open that
+# (stubs/ptyioctl). TIU_STANDIN=off leaves it out; TIU_STANDIN_PORT and TIU_STANDIN_STATE choose
+# its port and its state folder (default ~/.tiu-standin). It stops when the program ends.
+if [ "$TIU_STANDIN" != off ]; then
+  dotnet build stubs/TIUStandIn/TIUStandIn.vbproj -c Release -nologo -v q
+  bash stubs/ptyioctl/build.sh
+  standin_log=$(mktemp)
+  mono stubs/TIUStandIn/bin/Release/net48/TIUStandIn.exe >"$standin_log" 2>&1 &
+  standin=$!
+  trap 'kill $standin 2>/dev/null' EXIT
+  until grep -q "ready on" "$standin_log" || ! kill -0 $standin 2>/dev/null; do sleep 0.2; done
+  cat "$standin_log"
+  export LD_PRELOAD=$PWD/stubs/ptyioctl/libptyioctl.so
+fi
+
 cd "$bin"
 if [ -n "$DISPLAY" ]; then
   mono PelreVel0betaP.exe

@@ -35,10 +35,10 @@ Public Class StandIn
         Return File.ReadAllBytes(Path.Combine(StateDir, "memory.bin"))
     End Function
 
-    ''' <summary>Stops the unit (SIGINT, so it removes its /dev/ttyS link).</summary>
+    ''' <summary>Stops the unit (SIGTERM, so it removes its /dev/ttyS link).</summary>
     Public Sub [Stop]()
         If Not m_process.HasExited Then
-            Process.Start("kill", "-INT " & m_process.Id).WaitForExit()
+            Process.Start("kill", m_process.Id.ToString).WaitForExit()
             If Not m_process.WaitForExit(5000) Then m_process.Kill()
         End If
     End Sub
