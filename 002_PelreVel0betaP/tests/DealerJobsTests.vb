@@ -130,3 +130,177 @@ Public Class SerialNumberFileTests
     End Sub
 
 End Class
+
+''' <summary>
+''' The dealer and production jobs against the TIU stand-in (one PS3 O engine with 4 MB) that keeps
+''' what is written to the engine.
+''' </summary>
+Public Class DealerJobsTests
+
+    Private Shared ReadOnly Settings As PelreVel._0_betaP.My.MySettings = PelreVel._0_betaP.My.MySettings.Default
+
+    Public Sub New()
+        DealerUi.ResetDealer()
+    End Sub
+
+    ''' <summary>Registers dealer 920001 on its first login, through the main window.</summary>
+    Private Shared Function LogIn(ByVal ui As DealerUi) As mdiLoaderParent
+        Dim main As New mdiLoaderParent
+        ui.Logins.Enqueue("920001")
+        ui.Logins.Enqueue("920001")
+        main.mnLogin.PerformClick()
+        Assert.Equal("920001", Settings.DealerNumber)
+        Return main
+    End Function
+
+    Private Shared Function Find(ByVal form As Form, ByVal name As String) As Control
+        Return form.Controls.Find(name, True).Single()
+    End Function
+
+    ''' <summary>Fills in the data entry panel of either dealer send form and presses OK.</summary>
+    Private Shared Sub EnterData(ByVal form As Form, ByVal customer As String)
+        form.Show()
+        Dim values As New Dictionary(Of String, String) From {
+            {"txtCustomerName", customer}, {"txtPhoneNumber", "5551234567"}, {"txtZip", "12345"},
+            {"txtMELMEZAProductNumber", "1234567"}, {"txtEngineName", "F3 Diesel"}, {"txtEngineCabNumber", "1234"},
+            {"txtEngineRoadName", "Santa Fe"}, {"txtPCBRevData", "Rev C"}, {"txtSoundFilename", "f3.melmeza"}, {"txtDSPFilename", "dsp5.2"}}
+        For Each v In values
+            Find(form, v.Key).Text = v.Value
+        Next
+        CType(Find(form, "btnOKDataEntry"), Button).PerformClick()
+    End Sub
+
+    ''' <summary>The serial-number record as the engine keeps it (262 characters at 7634).</summary>
+    Private Shared Function EngineRecord(ByVal unit As StandIn) As String
+        Return Text.Encoding.ASCII.GetString(unit.Memory(), 7634, 262)
+    End Function
+
+    ''' <summary>Reads the data back through Get the SN Data from the Engine.</summary>
+    Private Shared Function GetData(ByVal ui As DealerUi) As Dictionary(Of String, String)
+        Dim form As New frmGettingMfgDataFromEngine
+        form.Show()
+        form.btnStartTIUSearch.PerformClick()
+        ui.WaitFor(Function() form.IsDisposed OrElse form.lblStatus.Text.StartsWith("Displaying"), "the data read back")
+        Assert.False(form.IsDisposed, String.Join(" | ", ui.Messages))
+        Dim shown = form.lvMfgData.Items.Cast(Of ListViewItem)().ToDictionary(Function(i) i.Text, Function(i) i.SubItems(1).Text)
+        form.btnExit.PerformClick()
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub DealerSendsTheSNDataReadsItBackAndSeesTheReport()
+        Using unit As New StandIn
+            Settings.ComPort = unit.PortName
+            DealerUi.Run(Sub(ui)
+                             Dim main As mdiLoaderParent = LogIn(ui)
+                             Dim form As New frmSendingMfgDataToEngine
+                             EnterData(form, "Pat Doe")
+                             form.btnStartTIUSearch.PerformClick()
+                             ui.WaitFor(Function() form.IsDisposed, "the send")
+                             Assert.True(ui.Saw("Sending the Serial Number Data to the Engine is Complete!"))
+
+                             ' The next serial number, in the engine, in the dealer's log and as the last one used.
+                             Dim serial As String = "920001" & Now.ToString("yyMMdd") & "1234567" & "70001"
+                             Assert.Contains(serial.PadLeft(32), EngineRecord(unit))
+                             Assert.StartsWith("70001" & vbTab & "920001" & vbTab & "1234567" & vbTab & serial & vbTab & "1234" & vbTab & "Santa Fe", File.ReadAllText(DealerUi.DealerFile("920001")))
+                             Assert.Equal("70001", Settings.LastSerialNumber)
+
+                             Dim shown = GetData(ui)
+                             Assert.Equal(serial, shown("Serial Number"))
+                             Assert.Equal("1234", shown("Cab Number"))
+                             Assert.Equal("Pat Doe", shown("Customer Name"))
+
+                             Assert.True(main.mnViewMfgDataReport.Enabled)
+                             Dim report As New frmViewMfgDataReport
+                             report.Show()
+                             Assert.Equal("70001", report.lvReport.Items.Cast(Of ListViewItem)().Single().Text)
+                             Assert.Equal("Pat Doe", report.lvReport.Items(0).SubItems(11).Text)
+
+                             ' Logging in again takes the last serial number from the log.
+                             main.mnLogin.PerformClick()
+                             ui.Logins.Enqueue("920001")
+                             main.mnLogin.PerformClick()
+                             Assert.Equal("70001", Settings.LastSerialNumber)
+                         End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DealerSendsTheSNDataWithASoundFile()
+        ' A 3V O/G sound file (bit 5 of byte 34), which the PS3 O engine takes.
+        Dim soundFile As String = Path.Combine(Path.GetTempPath(), "dealer-" & Guid.NewGuid().ToString("N") & ".melmeza")
+        Dim sound(64 * 1024 - 1) As Byte
+        For i As Integer = 0 To sound.Length - 1
+            sound(i) = CByte(i Mod 251)
+        Next
+        sound(34) = &H20
+        File.WriteAllBytes(soundFile, sound)
+        Using unit As New StandIn
+            Settings.ComPort = unit.PortName
+            DealerUi.Run(Sub(ui)
+                             LogIn(ui)
+                             Dim form As New frmSendingMfgDataToEngineWithSound
+                             EnterData(form, "Lee Roe")
+                             ui.Files.Enqueue(soundFile)
+                             form.btnStartTIUSearch.PerformClick()
+                             ui.WaitFor(Function() form.IsDisposed, "the send with the sound file", 300)
+                             Assert.True(ui.Saw("Complete"))
+                             Dim memory As Byte() = unit.Memory()
+                             Assert.Equal(sound.Skip(&H8000), memory.Skip(&H8000).Take(&H8000))
+                             Assert.Contains(("920001" & Now.ToString("yyMMdd") & "1234567" & "70001").PadLeft(32), EngineRecord(unit))
+                             Assert.StartsWith("70001" & vbTab & "920001", File.ReadAllText(DealerUi.DealerFile("920001")))
+                             Assert.Equal("70001", Settings.LastSerialNumber)
+                         End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DataEntryRequiresEachField()
+        DealerUi.Run(Sub(ui)
+                         LogIn(ui)
+                         Dim form As New frmSendingMfgDataToEngine
+                         EnterData(form, " ")
+                         Assert.Contains("Customer Name is required.", ui.Messages.Single())
+                         Assert.False(form.btnStartTIUSearch.Visible)
+                         Find(form, "txtZip").Text = "123"
+                         CType(Find(form, "btnOKDataEntry"), Button).PerformClick()
+                         Assert.Contains("Zip Code must be full 5 digits.", ui.Messages.Last())
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProductionSendsTheNextSerialNumberFromAFileAndGetsItBack()
+        Dim snFile As String = Path.Combine(Path.GetTempPath(), "sn-" & Guid.NewGuid().ToString("N") & ".txt")
+        File.WriteAllText(snFile,
+            "MELMEZA-SCS SERIAL NUMBER FILE (DO NOT CHANGE THIS LINE!)" & vbCrLf & "START:00000000123456251201765432100000" & vbCrLf &
+            "ENG CAB#:1234" & vbCrLf & "ENG ROAD NAME:Santa Fe" & vbCrLf & "ENG ENGINE TYPE:F3 Diesel" & vbCrLf & "DSP CODE INFO:dsp5.2" & vbCrLf &
+            "PCB REV:Rev C" & vbCrLf & "FLASH FILE NAME:f3.melmeza" & vbCrLf & "AUX:Hobby Shop" & vbCrLf &
+            "*********************************************************" & vbCrLf &
+            "00000000123456251210765432100007" & vbTab & "25/12/10" & vbTab & "10:00:00")
+        Using unit As New StandIn
+            Settings.ComPort = unit.PortName
+            DealerUi.Run(Sub(ui)
+                             Dim form As New frmSendingSNToEngineFromFile
+                             form.Show()
+                             ui.Files.Enqueue(snFile)
+                             form.btnStartTIUSearch.PerformClick()
+                             form.btnSendDataToEngine.PerformClick()
+                             ui.WaitFor(Function() ui.Saw("Sending the Serial Number Data to the Engine is Complete!"), "the send")
+                             ' The send writes the next number with today's date and appends it to the file.
+                             Dim serial As String = "00000000123456" & Now.ToString("yyMMdd") & "7654321" & "00008"
+                             Assert.Contains(serial & vbTab & Now.ToString("yy/MM/dd"), File.ReadAllLines(snFile).Last())
+                             Assert.Contains(serial, EngineRecord(unit))
+                             Assert.Equal(serial, form.txtFullSerialNumber.Text)
+
+                             form.txtFullSerialNumber.Text = ""
+                             form.btnGetDataFromEngine.PerformClick()
+                             ui.WaitFor(Function() form.btnExit.Visible AndAlso form.txtFullSerialNumber.Text <> "", "the data read back")
+                             Assert.Equal(serial, form.txtFullSerialNumber.Text)
+                             Assert.Equal("Hobby Shop", form.txtCustomerName.Text)
+
+                             Assert.Equal(serial, GetData(ui)("Serial Number"))
+                         End Sub)
+        End Using
+    End Sub
+
+End Class
