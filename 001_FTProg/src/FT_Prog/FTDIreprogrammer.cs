@@ -243,7 +243,7 @@ namespace FT_Prog
         }
 
         /// <summary>
-        /// Reads every device again, after the Program Devices dialog erased or wrote one.
+        /// Reads every device again; the Program Devices dialog calls it after an erase.
         /// </summary>
         public void reScanDevice()
         {
