@@ -155,7 +155,7 @@ Public Class RemoteJobsTests
         Dim file As String = CodeFile(&HF8000, code)
         Dim loaded = SendCode(New frmSendingCodeToTIU, file, "Sending the Code to the TIU Complete!")
         Assert.Equal(&HF8000, loaded.m_startAddress)
-        Assert.Equal(New String(loaded.m_byteCharArray, 2 * &HF8000, 2 * code.Length), BitConverter.ToString(code).Replace("-", ""))
+        Assert.Equal(BitConverter.ToString(code).Replace("-", ""), New String(loaded.m_byteCharArray, 2 * &HF8000, 2 * code.Length))
         Assert.Equal(file, Settings.Default.LastTIUFileName)
     End Sub
 
@@ -167,7 +167,7 @@ Public Class RemoteJobsTests
         Next
         Dim file As String = CodeFile(&H1E000, code)
         Dim loaded = SendCode(New frmSendingCodeToRemote, file, "Sending the Code to the Remote Complete!")
-        Assert.Equal(New String(loaded.m_byteCharArray, 2 * &H1E000, 2 * code.Length), BitConverter.ToString(code).Replace("-", ""))
+        Assert.Equal(BitConverter.ToString(code).Replace("-", ""), New String(loaded.m_byteCharArray, 2 * &H1E000, 2 * code.Length))
         Assert.Equal(file, Settings.Default.LastRemoteFileName)
     End Sub
 
