@@ -413,7 +413,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 ' the serial back to 32 with "0". An all-zero serial shows as an empty box and
                 ' pads back to 32 zeros.
                 txtFullSerialNumber.Text = txtFullSerialNumber.Text.TrimStart("0")
-                txtDate.Text = Line.Remove(0, Len(txtFullSerialNumber.Text)).Trim.Replace(vbTab, " - ")
+                txtDate.Text = Line.Remove(0, 32).Trim.Replace(vbTab, " - ")
                 lblNote.Text = "NOTE: This information reflects the last serial number in the file."
 
         End Select

@@ -100,6 +100,7 @@ Public Class SerialNumberFileTests
                          Assert.Empty(ui.Messages)
                          Assert.Equal(name, form.lblFileNameLoaded.Text)
                          Assert.Equal("123456251211765432100008", form.txtFullSerialNumber.Text)
+                         Assert.Equal("25/12/11 - 11:00:00", form.txtDate.Text)
                          Assert.Equal("Santa Fe", form.txtEngineRoadName.Text)
                          Assert.Equal("Hobby Shop", form.txtCustomerName.Text)
                          Assert.True(form.btnSendDataToEngine.Visible)
