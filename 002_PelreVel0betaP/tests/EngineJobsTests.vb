@@ -203,6 +203,14 @@ Public Class EngineJobsTests
             Assert.True(driver.Saw("Unable to search for TIU on " & port), run.Item1.Name)
         Next
 
+        ' Cancel before START: each engine form asks, and closes on Yes.
+        For Each form As Form In {New frmGettingSoundFromEngine, New frmSendingSoundToEngine, New frmSendingDSPToEngine}
+            driver.Messages.Clear()
+            form.Show()
+            Assert.True(driver.Run(form, 10, first:=Sub() CType(form.Controls.Find("btnCancel", True)(0), Button).PerformClick()))
+            Assert.True(driver.Saw("Are you sure you want to stop"), form.Name)
+        Next
+
         Dim comm As New frmCommunicationWindow
         comm.Show()
         driver.Messages.Clear()
