@@ -362,7 +362,7 @@ Public Class class_EngineSerialPort
         Return StartSectorWrite(sector, data, charAddress, charCount, 0, skipBlank)
     End Function
 
-    ''' <summary>As SendWriteSectorCommand, for an image whose index is the character address less charOffset.</summary>
+    ''' <summary>As SendWriteSectorCommand, for a code image placed as ImageIndex says.</summary>
     Public Function SendWriteSectorCommandWithOffset(ByVal sector As Integer, ByVal data() As Char, ByRef charAddress As Integer, _
                                                      ByRef charCount As Integer, ByVal charOffset As Integer) As String
         Return StartSectorWrite(sector, data, charAddress, charCount, charOffset, True)
@@ -374,7 +374,7 @@ Public Class class_EngineSerialPort
         Dim size As Integer = ConvertSectorToAddress(sector + 1) - address
         charAddress = 2 * address
         Dim used As Integer = size
-        Do While used > 0 AndAlso IsBlank(data, charAddress + 2 * (used - PAGE_SIZE) - charOffset, 2 * PAGE_SIZE)
+        Do While used > 0 AndAlso IsBlank(data, ImageIndex(charAddress + 2 * (used - PAGE_SIZE), charOffset), 2 * PAGE_SIZE)
             used -= PAGE_SIZE
         Loop
         If used = 0 AndAlso skipBlank Then
@@ -405,7 +405,7 @@ Public Class class_EngineSerialPort
         For a As Integer = ConvertSectorToAddress(sector) To sectorEnd - 1 Step READ_CHUNK
             Dim engine As String = ReadHex(a, Math.Min(READ_CHUNK, sectorEnd - a))
             For i As Integer = 0 To engine.Length - 1
-                If engine(i) <> Char.ToUpper(ImageChar(data, 2 * a + i - charOffset)) Then
+                If engine(i) <> Char.ToUpper(ImageChar(data, ImageIndex(2 * a + i, charOffset))) Then
                     Throw New ApplicationException("Verify failed in sector " & sector.ToString & " at " & Hex6(a + i \ 2))
                 End If
             Next
@@ -418,7 +418,7 @@ Public Class class_EngineSerialPort
     ''' they are more than half needs a slower pace.
     ''' </summary>
     Public Function GetBlockInterval(ByVal data() As Char, ByVal charAddress As Integer, ByVal charCount As Integer, ByVal charOffset As Integer) As Double
-        Dim start As Integer = charAddress - charOffset
+        Dim start As Integer = ImageIndex(charAddress, charOffset)
         Dim longCommands As Integer = 0
         Dim previous As Integer = ImageByte(data, start - 2)
         For i As Integer = start To start + charCount - 2 Step 2
@@ -476,6 +476,27 @@ Public Class class_EngineSerialPort
 #End Region
 
 #Region " Helpers "
+    ''' <summary>
+    ''' The image index of a character address. With no offset the image is the engine's memory.
+    ''' A code image (frmSendingDSPToEngine) is streamed from index address - 2 * region + 2 * start,
+    ''' where region is the EIS address of the code being sent and start the file's first address,
+    ''' and the offset it passes is 2 * region + 2 * start.
+    ''' </summary>
+    Private Function ImageIndex(ByVal charAddress As Integer, ByVal charOffset As Integer) As Integer
+        If charOffset = 0 Then Return charAddress
+        Dim region As String = m_EISDSPAddress
+        If m_BoilerCode Then
+            region = m_EISBoilerAddress
+        ElseIf m_FPGACode Then
+            region = m_EISFPGAAddress
+        ElseIf m_DCC_CV Then
+            region = m_EISDCC_CVAddress
+        ElseIf m_HardwareTable Then
+            region = m_EIS_HARDWARE_Address
+        End If
+        Return charAddress + charOffset - 4 * CInt(Val("&H" & region & "&"))
+    End Function
+
     Private Sub EnsureCharArray(ByVal length As Integer)
         If m_byteCharArray.Length < length Then
             Dim old As Integer = m_byteCharArray.Length

@@ -119,12 +119,12 @@ Public Class EngineJobsTests
         End Using
     End Sub
 
-    ''' <summary>Writes an S-record file: S0 with the tuple code, S2 records of 32 bytes from address 0.</summary>
-    Private Shared Sub WriteSRecord(ByVal file As String, ByVal tupleCode As Integer, ByVal data() As Byte)
+    ''' <summary>Writes an S-record file: S0 with the tuple code, S2 records of 32 bytes from address start.</summary>
+    Private Shared Sub WriteSRecord(ByVal file As String, ByVal tupleCode As Integer, ByVal data() As Byte, Optional ByVal start As Integer = 0)
         Dim lines As New List(Of String)
         lines.Add(Record("S0", 2, 0, New Byte() {0, CByte(tupleCode)}))
         For a As Integer = 0 To data.Length - 1 Step 32
-            lines.Add(Record("S2", 3, a, data.Skip(a).Take(32).ToArray))
+            lines.Add(Record("S2", 3, start + a, data.Skip(a).Take(32).ToArray))
         Next
         lines.Add(Record("S8", 3, 0, New Byte() {}))
         IO.File.WriteAllLines(file, lines)
@@ -159,9 +159,10 @@ Public Class EngineJobsTests
         Next
         Using unit As New StandIn
             Dim file As String = TempFile("dsp.srec")
-            WriteSRecord(file, 2, code)
+            ' The EIS places the DSP code at 40000 hex; this file's addresses are the engine's, the
+            ' zip's below start at 0.
+            WriteSRecord(file, 2, code, &H40000)
             SendFlashCode(unit, file)
-            ' The EIS places the DSP code at 40000 hex.
             Assert.Equal(code, unit.Memory.Skip(&H40000).Take(code.Length).ToArray)
 
             Dim fpga() As Byte = code.Reverse.ToArray

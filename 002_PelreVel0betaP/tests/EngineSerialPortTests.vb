@@ -34,8 +34,10 @@ Public Class EngineSerialPortTests
         Assert.Equal("Skipped", port.SendWriteSectorCommand(8, image, address, count, True))
         Assert.Equal(2 * &H10000, address)
         Assert.Equal(2 * &H10000, count)
-        ' With an offset the image index is the character address less the offset.
-        Assert.Equal("Skipped", port.SendWriteSectorCommandWithOffset(9, image, address, count, 2 * &H10000))
+        ' A code image for the region at 10000 hex whose file starts at 0: sector 8 is its index 0 on.
+        port.m_EISDSPAddress = "10000"
+        Assert.Equal("Skipped", port.SendWriteSectorCommandWithOffset(8, image, address, count, 2 * &H10000))
+        Assert.Equal(2 * &H10000, address)
     End Sub
 
     <Fact>
@@ -45,8 +47,10 @@ Public Class EngineSerialPortTests
         Assert.Equal(0.0, port.GetBlockInterval(smooth, 2, 30, 0))
         Dim jumps() As Char = "00FF00FF00FF00FF".ToCharArray
         Assert.Equal(1.0, port.GetBlockInterval(jumps, 2, 14, 0))
-        ' The offset moves the block within the image.
+        ' A code image: region at 4, file start 0 (offset 8), so address 12 is index 4.
+        port.m_EISDSPAddress = "4"
         Assert.Equal(1.0, port.GetBlockInterval(jumps, 12, 4, 8))
+        Assert.Equal(0.0, port.GetBlockInterval(smooth, 12, 4, 8))
     End Sub
 
     <Fact>
