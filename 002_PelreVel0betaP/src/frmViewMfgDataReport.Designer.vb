@@ -77,24 +77,43 @@ Partial Class frmViewMfgDataReport
         Me.lvReport.TabIndex = 2
         Me.lvReport.View = System.Windows.Forms.View.Details
         Me.ColumnHeader1.Text = "Serial"
+        Me.ColumnHeader1.Width = 50
         Me.ColumnHeader2.Text = "Dealer"
+        Me.ColumnHeader2.Width = 55
         Me.ColumnHeader3.Text = "Product Number"
+        Me.ColumnHeader3.Width = 95
         Me.ColumnHeader4.Text = "Full Serial Number"
+        Me.ColumnHeader4.Width = 175
         Me.ColumnHeader5.Text = "Cab Number"
+        Me.ColumnHeader5.Width = 75
         Me.ColumnHeader6.Text = "Road Name"
+        Me.ColumnHeader6.Width = 90
         Me.ColumnHeader7.Text = "Engine Name"
+        Me.ColumnHeader7.Width = 90
         Me.ColumnHeader8.Text = "PCB Revision"
+        Me.ColumnHeader8.Width = 80
         Me.ColumnHeader9.Text = "Sound Filename"
+        Me.ColumnHeader9.Width = 90
         Me.ColumnHeader10.Text = "Date"
+        Me.ColumnHeader10.Width = 80
         Me.ColumnHeader11.Text = "Flash Code Filename"
+        Me.ColumnHeader11.Width = 100
         Me.ColumnHeader12.Text = "Customer Name"
+        Me.ColumnHeader12.Width = 110
         Me.ColumnHeader13.Text = "Address 1"
+        Me.ColumnHeader13.Width = 110
         Me.ColumnHeader14.Text = "Address 2"
+        Me.ColumnHeader14.Width = 80
         Me.ColumnHeader15.Text = "City"
+        Me.ColumnHeader15.Width = 80
         Me.ColumnHeader16.Text = "State"
+        Me.ColumnHeader16.Width = 45
         Me.ColumnHeader17.Text = "Zip"
+        Me.ColumnHeader17.Width = 50
         Me.ColumnHeader18.Text = "Telephone"
+        Me.ColumnHeader18.Width = 85
         Me.ColumnHeader19.Text = "E-mail"
+        Me.ColumnHeader19.Width = 130
         '
         'lblCount
         '
