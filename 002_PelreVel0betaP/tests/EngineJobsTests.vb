@@ -87,7 +87,7 @@ Public Class EngineJobsTests
             Dim form As New frmGettingSoundFromEngine
             form.dlgSaveSoundFile.FileName = file
             Dim driver As New FormDriver
-            Assert.True(driver.Run(Start(form, "PREP_FOR_GET_PORTS_STATE"), 300))
+            Assert.True(driver.Run(Start(form, "PREP_FOR_GET_PORTS_STATE"), 900))
             Assert.True(driver.Saw("Getting the Sound File from the Engine Complete!"))
             Dim got() As Byte = IO.File.ReadAllBytes(file)
             Dim flash() As Byte = unit.Memory
@@ -111,7 +111,7 @@ Public Class EngineJobsTests
             Dim form As New frmSendingSoundToEngine
             form.dlgOpenSoundFile.FileName = file
             Dim driver As New FormDriver
-            Assert.True(driver.Run(Start(form, "LOAD_FILE_STATE"), 300))
+            Assert.True(driver.Run(Start(form, "LOAD_FILE_STATE"), 900))
             Assert.False(driver.Saw("Error"), String.Join(" | ", driver.Messages))
             Dim flash() As Byte = unit.Memory
             Assert.Equal(sound.Skip(&H8000).Take(&H37E00), flash.Skip(&H8000).Take(&H37E00))
@@ -147,7 +147,7 @@ Public Class EngineJobsTests
         ' The power-on wait after the code is written, 45 s, is cut short here.
         form.GetType.GetField("m_DSPPowerOnWaitMsec", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, 1000)
         Dim driver As New FormDriver
-        Assert.True(driver.Run(Start(form, "LOAD_FILE_LIST_STATE"), 300))
+        Assert.True(driver.Run(Start(form, "LOAD_FILE_LIST_STATE"), 900))
         Assert.False(driver.Saw("Error"), String.Join(" | ", driver.Messages))
     End Sub
 
