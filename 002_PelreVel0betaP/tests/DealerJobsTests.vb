@@ -3,10 +3,15 @@
 ''' and the serial-number file of the production edition.
 ''' </summary>
 Public Class DealerLoginTests
+    Implements IDisposable
 
     Private Shared ReadOnly Settings As PelreVel._0_betaP.My.MySettings = PelreVel._0_betaP.My.MySettings.Default
 
     Public Sub New()
+        DealerUi.ResetDealer()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
         DealerUi.ResetDealer()
     End Sub
 
@@ -137,10 +142,15 @@ End Class
 ''' what is written to the engine.
 ''' </summary>
 Public Class DealerJobsTests
+    Implements IDisposable
 
     Private Shared ReadOnly Settings As PelreVel._0_betaP.My.MySettings = PelreVel._0_betaP.My.MySettings.Default
 
     Public Sub New()
+        DealerUi.ResetDealer()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
         DealerUi.ResetDealer()
     End Sub
 
