@@ -77,6 +77,7 @@ Public Class frmGettingMfgDataFromEngine
 
     Private Sub tmrStateMachine_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrStateMachine.Tick
         Static access_port As Integer = -1
+        Static totalWait As Integer = 0
         Dim strData As String = Nothing
         Dim strMsg As String
 
@@ -94,6 +95,7 @@ Public Class frmGettingMfgDataFromEngine
                     lblEngineType.Text = "??"
                     lblEngineMemory.Text = "??"
                     m_engineAddress = Nothing
+                    totalWait = 0
                     NextState(STATE_MACHINE.GET_PORTS_STATE)
 
                 Case STATE_MACHINE.GET_PORTS_STATE
@@ -128,6 +130,12 @@ Public Class frmGettingMfgDataFromEngine
 
                 Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
                     ShowStatus("Searching for TIU")
+                    totalWait += 1
+                    If totalWait > 50 Then
+                        MsgBox("WARNING: The program is having a hard time finding a TIU connected." & vbNewLine &
+                               "Confirm that all the connections are correct and cycle power on the TIU.", MsgBoxStyle.Exclamation)
+                        totalWait = 0
+                    End If
                     Try
                         strMsg = m_EngineSerialPortAccess.CheckForY1EchoAndResponse
                         If strMsg = "Success" Then
