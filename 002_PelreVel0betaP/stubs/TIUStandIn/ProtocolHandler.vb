@@ -54,7 +54,13 @@ Public Class Dispatcher
             Array.Copy(buffer, chunk, n)
             Dim baud As Integer = m_port.Baud
             For Each h As ProtocolHandler In m_handlers
-                If h.Take(baud, chunk) Then Exit For
+                Try
+                    If h.Take(baud, chunk) Then Exit For
+                Catch ex As Exception
+                    ' A handler's fault is shown and the unit keeps running.
+                    Console.Error.WriteLine(h.GetType.Name & ": " & ex.ToString)
+                    Exit For
+                End Try
             Next
         Loop
     End Sub
