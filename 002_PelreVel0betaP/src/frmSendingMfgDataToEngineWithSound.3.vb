@@ -744,7 +744,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                       & vbNewLine & "Download the latest TIU code version and try again.", _
                       MsgBoxStyle.Critical)
                     m_PresentState = STATE_MACHINE.CANCEL_STATE
-                Else
+                ElseIf m_PresentState <> STATE_MACHINE.CANCEL_STATE Then
                     m_PresentState = STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 End If
 

@@ -266,6 +266,29 @@ Public Class DealerJobsTests
     End Sub
 
     <Fact>
+    Public Sub ASoundFileTooLargeForTheUnitStopsTheSend()
+        ' A 2 MB 3V O/G file needs long addressing, which this unit lacks.
+        Dim soundFile As String = Path.Combine(Path.GetTempPath(), "dealer-" & Guid.NewGuid().ToString("N") & ".melmeza")
+        Dim sound(1024 * 1024) As Byte
+        sound(34) = &H20
+        File.WriteAllBytes(soundFile, sound)
+        Using unit As New StandIn("type=1" & vbLf & "memory=2" & vbLf & "address=4" & vbLf & "quality=100" & vbLf & "longaddress=0" & vbLf & "extendedaddress=0" & vbLf)
+            Settings.ComPort = unit.PortName
+            DealerUi.Run(Sub(ui)
+                             LogIn(ui)
+                             Dim form As New frmSendingMfgDataToEngineWithSound
+                             EnterData(form, "Lee Roe")
+                             ui.Files.Enqueue(soundFile)
+                             form.btnStartTIUSearch.PerformClick()
+                             ui.WaitFor(Function() form.IsDisposed OrElse ui.Saw("Complete"), "the send to stop")
+                             Assert.True(ui.Saw("does not support long addressing"))
+                             Assert.False(ui.Saw("Complete"))
+                             Assert.Equal("70000", Settings.LastSerialNumber)
+                         End Sub)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DataEntryRequiresEachField()
         DealerUi.Run(Sub(ui)
                          LogIn(ui)
