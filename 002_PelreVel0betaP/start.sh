@@ -58,6 +58,11 @@ if [ "$TIU_STANDIN" != off ]; then
   export LD_PRELOAD="$PWD/stubs/ptyioctl/libptyioctl.so $PWD/stubs/ptyread/libptyread.so"
 fi
 
+# The dealer's log is "<StartupPath>\<number>.txt": under Mono the name "net48\<number>.txt" beside the
+# net48 folder. The login looks for other dealers' logs in the folder "<StartupPath>\": lay that out
+# as a link to the folder that holds the logs.
+ln -sfn . "$(dirname "$bin")/$(basename "$bin")\\"
+
 cd "$bin"
 if [ -n "$DISPLAY" ]; then
   mono PelreVel0betaP.exe
