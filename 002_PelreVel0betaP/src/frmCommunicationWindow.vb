@@ -102,7 +102,7 @@ Public Class frmCommunicationWindow
                     ' ReadExisting returns only what is already buffered, possibly an empty
                     ' string, and does not wait. Every 10 ms tick appends it to the receive box.
                     ' Errors are ignored and the state stays here.
-                    strbuf = If(SerialPortAccess.BytesToRead > 0, SerialPortAccess.ReadExisting, "")
+                    strbuf = SerialPortAccess.ReadExisting
                     txtReceive.Text &= strbuf
                 Catch ex As Exception
                     'nothing in buffer
@@ -194,7 +194,7 @@ Public Class frmCommunicationWindow
             Try
                 ' Anything already pending is discarded so that the ReadLine below gets the reply
                 ' to this command and not earlier output.
-                SerialPortAccess.DiscardInBuffer()
+                buf = SerialPortAccess.ReadExisting
                 ' WriteLine adds the port's NewLine after the explicit CR.
                 SerialPortAccess.WriteLine("H2" & vbCr)
                 ' Appending to txtSend.Text does not raise KeyPress, so the log line is not sent
@@ -211,7 +211,7 @@ Public Class frmCommunicationWindow
                     ' Mid(instr, 4, 4) gives "ABCD", the four characters passed to
                     ' CalculatePassword.
                     code = tp.CalculatePassword(Mid(instr, keyIndex + 4, 4))
-                    SerialPortAccess.DiscardInBuffer()
+                    buf = SerialPortAccess.ReadExisting
                     SerialPortAccess.WriteLine("H3" & code & vbCr)
                     txtSend.Text &= "H3" & code & vbCrLf
                     instr = SerialPortAccess.ReadLine.Trim
@@ -242,7 +242,7 @@ Public Class frmCommunicationWindow
             Try
                 ' Pending input is read and dropped before the command, so it never reaches the
                 ' receive box.
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("K004000" & vbCr)
                 txtSend.Text &= "K004000" & vbCrLf
             Catch ex As SystemException
@@ -253,7 +253,7 @@ Public Class frmCommunicationWindow
     Private Sub btnR000000000100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnR004000000100.Click
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("R004000000100" & vbCr)
                 txtSend.Text &= "R004000000100" & vbCrLf
             Catch ex As SystemException
@@ -264,7 +264,7 @@ Public Class frmCommunicationWindow
     Private Sub btnSendData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendData.Click
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 ' No CR is appended, so only the port's NewLine ends this line.
                 SerialPortAccess.WriteLine("00112233445566778899AABBCCDDEEFF")
                 ' The log entry has no line break, so the next entry continues on the same line.
@@ -278,7 +278,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000000000008_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000000000008" & vbCr)
                 txtSend.Text &= "W000000000008" & vbCrLf
             Catch ex As SystemException
@@ -289,7 +289,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000010000008_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000010000008" & vbCr)
                 txtSend.Text &= "W000010000008" & vbCrLf
             Catch ex As SystemException
@@ -300,7 +300,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000020000008_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000020000008" & vbCr)
                 txtSend.Text &= "W000020000008" & vbCrLf
             Catch ex As SystemException
@@ -312,7 +312,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000030000008_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000030000008" & vbCr)
                 txtSend.Text &= "W000030000008" & vbCrLf
             Catch ex As SystemException
@@ -323,7 +323,7 @@ Public Class frmCommunicationWindow
     Private Sub btnSendData08_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("0011223344556677")
                 txtSend.Text &= "0011223344556677"
             Catch ex As SystemException
@@ -335,7 +335,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000009000008_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000008000008" & vbCr)
                 txtSend.Text &= "W000008000008" & vbCrLf
             Catch ex As SystemException
@@ -346,7 +346,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000019000008_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000018000008" & vbCr)
                 txtSend.Text &= "W000018000008" & vbCrLf
             Catch ex As SystemException
@@ -357,7 +357,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000029000008_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000028000008" & vbCr)
                 txtSend.Text &= "W000028000008" & vbCrLf
             Catch ex As SystemException
@@ -369,7 +369,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000039000008_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000038000008" & vbCr)
                 txtSend.Text &= "W000038000008" & vbCrLf
             Catch ex As SystemException
@@ -380,7 +380,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000000000010_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnW004000000010.Click
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W004000000010" & vbCr)
                 txtSend.Text &= "W004000000010" & vbCrLf
             Catch ex As SystemException
@@ -391,7 +391,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000010000010_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000010000010" & vbCr)
                 txtSend.Text &= "W000010000010" & vbCrLf
             Catch ex As SystemException
@@ -402,7 +402,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000020000010_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000020000010" & vbCr)
                 txtSend.Text &= "W000020000010" & vbCrLf
             Catch ex As SystemException
@@ -414,7 +414,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW000030000010_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W000030000010" & vbCr)
                 txtSend.Text &= "W000030000010" & vbCrLf
             Catch ex As SystemException
@@ -425,7 +425,7 @@ Public Class frmCommunicationWindow
     Private Sub btnK010000_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("K010000" & vbCr)
                 txtSend.Text &= "K010000" & vbCrLf
             Catch ex As SystemException
@@ -436,7 +436,7 @@ Public Class frmCommunicationWindow
     Private Sub btnK020000_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("K020000" & vbCr)
                 txtSend.Text &= "K020000" & vbCrLf
             Catch ex As SystemException
@@ -447,7 +447,7 @@ Public Class frmCommunicationWindow
     Private Sub btnR000000100000_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("R000000010000" & vbCr)
                 txtSend.Text &= "R000000010000" & vbCrLf
             Catch ex As SystemException
@@ -458,7 +458,7 @@ Public Class frmCommunicationWindow
     Private Sub btnR020000100000_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("R020000010000" & vbCr)
                 txtSend.Text &= "R020000010000" & vbCrLf
             Catch ex As SystemException
@@ -470,7 +470,7 @@ Public Class frmCommunicationWindow
     Private Sub btnR010000010000_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("R010000010000" & vbCr)
                 txtSend.Text &= "R010000010000" & vbCrLf
             Catch ex As SystemException
@@ -481,7 +481,7 @@ Public Class frmCommunicationWindow
     Private Sub btnK380000_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnK380000.Click
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("K380000" & vbCr)
                 txtSend.Text &= "K380000" & vbCrLf
             Catch ex As SystemException
@@ -492,7 +492,7 @@ Public Class frmCommunicationWindow
     Private Sub btnR380000000100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnR380000000100.Click
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("R380000000100" & vbCr)
                 txtSend.Text &= "R380000000100" & vbCrLf
             Catch ex As SystemException
@@ -503,7 +503,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW380000000010_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnW380000000010.Click
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W380000000010" & vbCr)
                 txtSend.Text &= "W380000000010" & vbCrLf
             Catch ex As SystemException
@@ -514,7 +514,7 @@ Public Class frmCommunicationWindow
     Private Sub btnSendEISData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendEISData.Click
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 ' Sent as one line with only the port's NewLine after it, unlike the commands that
                 ' add a CR.
                 SerialPortAccess.WriteLine("45495321AFBB0300010000002400000001100400505200000220080000003B00000001000320080000003C000000020000000000")
@@ -527,7 +527,7 @@ Public Class frmCommunicationWindow
     Private Sub btnW004000000034_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnW004000000034.Click
         If SerialPortAccess.IsOpen Then
             Try
-                SerialPortAccess.DiscardInBuffer()
+                Dim buf As String = SerialPortAccess.ReadExisting
                 SerialPortAccess.WriteLine("W004000000034" & vbCr)
                 txtSend.Text &= "W004000000034" & vbCrLf
             Catch ex As SystemException
