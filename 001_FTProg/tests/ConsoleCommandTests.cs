@@ -71,7 +71,7 @@ namespace FT_Prog.Tests
                 Assert.NotEqual(0xFFFF, sim.Words("b")[1]);
 
                 Assert.Equal(commandClass.SUCCESS, SimFolder.Run(out output, "scan", "eras", "1", "eras", "0"));
-                Assert.Contains("erased successfully.", output);
+                Assert.Contains("Device 1 erased successfully.", output);
                 Assert.All(sim.Words("b"), w => Assert.Equal(0xFFFF, w));
                 Assert.Contains("It is not possible to erase an FT232R device.", output);
                 Assert.Equal(0x0403, sim.Words("a")[1]);

@@ -630,7 +630,7 @@ namespace FT_Prog_CmdLine
                     }
                     else if (pDev.EraseDevice(devices[index]))
                     {
-                        Console.WriteLine("Device " + devices[index] + " erased successfully.");
+                        Console.WriteLine("Device " + deviceNumber + " erased successfully.");
                         if (ENUMERATE == true)
                         {
                             Console.WriteLine("Re-enumerating Device " + deviceNumber + ".");
@@ -660,7 +660,7 @@ namespace FT_Prog_CmdLine
             {
                 if (pDev.EraseDevice(devices[i]))
                 {
-                    Console.WriteLine("Device " + devices[i] + " erased successfully.");
+                    Console.WriteLine("Device " + i + " erased successfully.");
                     if (ENUMERATE == true)
                     {
                         Console.WriteLine("Re-enumerating Device " + i + ".");
