@@ -10,8 +10,8 @@ for p in $(ls */src/*/*.csproj */src/*.vbproj */stubs/*/*.csproj */stubs/*/*.vbp
 done
 for f in */stubs/*/build.sh; do [ -f "$f" ] && bash "$f"; done
 # Lets Mono's SerialPort open the TIU stand-in's pseudo-terminal (002_PelreVel0betaP/stubs/ptyioctl)
-# and drop stale input from it as on Windows (stubs/ptyread).
-export LD_PRELOAD="$PWD/002_PelreVel0betaP/stubs/ptyioctl/libptyioctl.so $PWD/002_PelreVel0betaP/stubs/ptyread/libptyread.so"
+# and read it as on Windows.
+export LD_PRELOAD="$PWD/002_PelreVel0betaP/stubs/ptyioctl/libptyioctl.so"
 runner=$(ls -d ${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 passed=0; failed=0; rc=0
 for dll in */tests/bin/Release/net48/*.Tests.dll; do

@@ -42,20 +42,18 @@ done
 
 # The TIU stand-in (stubs/TIUStandIn: the interface unit with one engine behind it) on a
 # pseudo-terminal linked as /dev/ttyS<N>, and the library that lets Mono's SerialPort open that
-# (stubs/ptyioctl). TIU_STANDIN=off leaves it out; TIU_STANDIN_PORT and TIU_STANDIN_STATE choose
+# (stubs/ptyioctl, which also makes ReadExisting on it return at once, as on Windows). TIU_STANDIN=off leaves it out; TIU_STANDIN_PORT and TIU_STANDIN_STATE choose
 # its port and its state folder (default ~/.tiu-standin). It stops when the program ends.
-# stubs/ptyread makes ReadExisting on the pseudo-terminal return at once, as on Windows.
 if [ "$TIU_STANDIN" != off ]; then
   dotnet build stubs/TIUStandIn/TIUStandIn.vbproj -c Release -nologo -v q
   bash stubs/ptyioctl/build.sh
-  bash stubs/ptyread/build.sh
   standin_log=$(mktemp)
   mono stubs/TIUStandIn/bin/Release/net48/TIUStandIn.exe >"$standin_log" 2>&1 &
   standin=$!
   trap 'kill $standin 2>/dev/null' EXIT
   until grep -q "ready on" "$standin_log" || ! kill -0 $standin 2>/dev/null; do sleep 0.2; done
   cat "$standin_log"
-  export LD_PRELOAD="$PWD/stubs/ptyioctl/libptyioctl.so $PWD/stubs/ptyread/libptyread.so"
+  export LD_PRELOAD="$PWD/stubs/ptyioctl/libptyioctl.so"
 fi
 
 # The dealer's log is "<StartupPath>\<number>.txt": under Mono the name "net48\<number>.txt" beside the
