@@ -42,6 +42,10 @@ namespace FT_Prog.Tests
                 Assert.Equal(commandClass.SUCCESS, SimFolder.Run(out output, "scan"));
                 Assert.Matches(@"Device 1: FT2232H, Widget, FT[0-9A-Z]{1,6}\r?\n", output);
                 Assert.Contains("Device 0: FT232R, , ", output);
+
+                // "*" programs the chips of the template's type and passes over the others.
+                Assert.Equal(commandClass.SUCCESS, SimFolder.Run(out output, "scan", "prog", "*", sim.Template(new FT4232H(), "Quad")));
+                Assert.Equal("Device 2 programmed successfully!", output.Split('\n').Single(l => l.Contains("programmed")).Trim());
             }
         }
 
@@ -75,6 +79,11 @@ namespace FT_Prog.Tests
                 Assert.All(sim.Words("b"), w => Assert.Equal(0xFFFF, w));
                 Assert.Contains("It is not possible to erase an FT232R device.", output);
                 Assert.Equal(0x0403, sim.Words("a")[1]);
+
+                // "eras-e" cycles the port and leaves the next command to run.
+                SimFolder.Run(out output, "scan", "eras-e", "1", "vers");
+                Assert.Contains("Re-enumerating Device 1.", output);
+                Assert.Contains("FT_Prog-CommandLine", output);
             }
         }
 

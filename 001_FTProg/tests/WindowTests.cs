@@ -103,6 +103,10 @@ namespace FT_Prog.Tests
                 Choose(w, 1, "Manufacturer");
                 Assert.Equal("Widget", w.tbProDesc.Text);
 
+                // A vendor ID that is not hex is not stored.
+                w.tbVendorID.Text = "ZZZZ";
+                Assert.Equal("0403", ft.USB_Device_Descriptor.idVendor);
+
                 string path = Path.Combine(sim.Dir, "t.xml");
                 Assert.True(w.saveTemplate(ft, path));
                 Assert.False(ft.isEdited);
@@ -111,6 +115,12 @@ namespace FT_Prog.Tests
                 Assert.True(t.Hardware_Specific.Suspend_DBUS7);
                 Assert.True(t.Hardware_Specific.Port_A.Hardware_A._245FIFO);
                 Assert.False(t.Hardware_Specific.Port_A.Hardware_A.UART);
+
+                // Strings too long for the chip come back as the defaults, in the boxes and the device.
+                w.tbProDesc.Text = new string('x', 55);
+                Choose(w, 1, "Product_Description");
+                Assert.Equal("USB <-> Serial Converter", w.tbProDesc.Text);
+                Assert.Equal(w.tbProDesc.Text, ft.USB_String_Descriptors.Product_Description);
             }
         }
 

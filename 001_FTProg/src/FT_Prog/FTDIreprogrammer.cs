@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.IO;
 using System.Windows.Forms;
 using System.Xml;
@@ -335,6 +336,10 @@ namespace FT_Prog
             chbAutoGenerate.Enabled = true;
             lblBlankDevice.Text = current.EEPROMBlank ? "BLANK DEVICE" : "";
             current.LoadDevice(this);
+            // LoadDevice shows the default strings when the device's are too long for the chip;
+            // the device then takes what the boxes show.
+            storeSetting(tbManuf);
+            storeSetting(tbProDesc);
             loading = false;
         }
 
@@ -377,6 +382,7 @@ namespace FT_Prog
             FTDevice.FT_USB_Config_Descriptor cd = current.USB_Config_Descriptor;
             FTDevice.FT_USB_String_Descriptors sd = current.USB_String_Descriptors;
             uint maxPower;
+            ushort id;
 
             if (c == cbCustomVIDPID)
             {
@@ -386,8 +392,8 @@ namespace FT_Prog
                 if (cbCustomVIDPID.SelectedIndex < 2)
                     tbVendorID.Text = FTDevice.FTDI_Default_VID;
             }
-            else if (c == tbVendorID) dd.idVendor = c.Text;
-            else if (c == tbProductID) dd.idProduct = c.Text;
+            else if (c == tbVendorID && ushort.TryParse(c.Text, NumberStyles.HexNumber, null, out id)) dd.idVendor = c.Text;
+            else if (c == tbProductID && ushort.TryParse(c.Text, NumberStyles.HexNumber, null, out id)) dd.idProduct = c.Text;
             else if (c == cbUSBVerNo) dd.bcdUSB = c.Text;
             else if (c == rbBusPower) cd.bmAttributes.BusPowered = on(c);
             else if (c == rbSelfPower) cd.bmAttributes.SelfPowered = on(c);

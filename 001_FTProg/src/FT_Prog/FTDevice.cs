@@ -317,8 +317,8 @@ namespace FT_Prog
 
         public bool applyTemplate(FTDevice ft)
         {
-            //names of chip type must match
-            if (ft.Chip_Details.Type != this.Chip_Details.Type)
+            //names of chip type must match; null is a template of another class
+            if (ft == null || ft.Chip_Details.Type != this.Chip_Details.Type)
                 return false;
 
                 this.USB_String_Descriptors.SerialNumber_AutoGenerate = ft.USB_String_Descriptors.SerialNumber_AutoGenerate;
@@ -364,8 +364,7 @@ namespace FT_Prog
         /// <returns></returns>
         public virtual bool ApplyTemplate(object ft)
         {
-            // Anything that is not an FTDevice becomes null, and applyTemplate then throws
-            // NullReferenceException.
+            // Anything that is not an FTDevice becomes null, which applyTemplate refuses.
             return applyTemplate(ft as FTDevice);
         }
 

@@ -247,7 +247,7 @@ namespace FT_Prog_CmdLine
 
                         case "eras-e":
                             status = eraseCommandHandler(arguments);
-                            argumentsEaten += 2;
+                            argumentsEaten++;
                             break;
 
                         // The handler reads the device list one position ahead and does not move
