@@ -12,6 +12,8 @@ for f in */stubs/*/build.sh; do [ -f "$f" ] && bash "$f"; done
 # Lets Mono's SerialPort open the TIU stand-in's pseudo-terminal (002_PelreVel0betaP/stubs/ptyioctl)
 # and read it as on Windows.
 export LD_PRELOAD="$PWD/002_PelreVel0betaP/stubs/ptyioctl/libptyioctl.so"
+# With no sound card, a null ALSA output (002_PelreVel0betaP/stubs/nullsound) for Mono's SystemSounds.
+[ -e /dev/snd ] || export ALSA_CONFIG_PATH="$PWD/002_PelreVel0betaP/stubs/nullsound/asound.conf"
 runner=$(ls -d ${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 passed=0; failed=0; rc=0
 for dll in */tests/bin/Release/net48/*.Tests.dll; do

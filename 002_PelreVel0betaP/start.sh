@@ -61,6 +61,9 @@ fi
 # as a link to the folder that holds the logs.
 ln -sfn . "$(dirname "$bin")/$(basename "$bin")\\"
 
+# With no sound card, a null ALSA output (stubs/nullsound), so the program's sounds end at once.
+[ -e /dev/snd ] || export ALSA_CONFIG_PATH="$PWD/stubs/nullsound/asound.conf"
+
 cd "$bin"
 if [ -n "$DISPLAY" ]; then
   mono PelreVel0betaP.exe

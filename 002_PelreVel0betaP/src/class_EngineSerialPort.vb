@@ -75,8 +75,9 @@ Public Class class_EngineSerialPort
     Private Const ODOMETER_ADDRESS As Integer = &H1F00
     Private Const CHRONO_ADDRESS As Integer = &H1F08
     Private Const COUNTER_LENGTH As Integer = 8
-    Private Const LOADER_DATA_ADDRESS As Integer = &H1F10
-    Private Const LOADER_DATA_LENGTH As Integer = 14
+    ' The loader record, as the Get forms read it: PC name (9), address (2), date (6).
+    Private Const LOADER_DATA_ADDRESS As Integer = 6480
+    Private Const LOADER_DATA_LENGTH As Integer = 17
     Private Const CHECKSUM_ADDRESS As Integer = &H1F1E
     ' EE parameters 0-127 and 128-255 sit at these character offsets of a sound file image.
     Private Const EE_PARAM_LOW_OFFSET As Integer = &H8000
@@ -89,6 +90,8 @@ Public Class class_EngineSerialPort
     Private Const SHORT_COMMAND_STEP As Integer = 16
 
     Private m_flashID As String = Nothing
+    ' The engine address last chosen with "y", which the loader record keeps.
+    Private m_selectedAddress As String = Nothing
 #End Region
 
     Public Sub New()
@@ -121,6 +124,7 @@ Public Class class_EngineSerialPort
         If Not answer.StartsWith(command) OrElse Not answer.EndsWith(expectedEnd) Then
             Throw New ApplicationException("The TIU answered """ & answer & """ to """ & command & """")
         End If
+        If command.StartsWith("y") Then m_selectedAddress = command.Substring(1)
         Return answer
     End Function
 
@@ -444,9 +448,12 @@ Public Class class_EngineSerialPort
         CopyFromEngine(data, CHRONO_ADDRESS, COUNTER_LENGTH)
     End Sub
 
-    ''' <summary>Puts the dealer number and the date (yyMMdd) into the image's loader field.</summary>
+    ''' <summary>
+    ''' Puts the loader record into the image: this PC's name, the engine address chosen with "y"
+    ''' stored one less than the Get forms show it, and the date (yyMMdd).
+    ''' </summary>
     Public Sub InsertLoaderData(ByVal data() As Char)
-        Dim text As String = (My.Settings.DealerNumber & "").PadRight(8).Substring(0, 8) & Now.ToString("yyMMdd")
+        Dim text As String = My.Computer.Name.PadRight(9).Substring(0, 9) & (CInt(m_selectedAddress) - 1).ToString("00") & Now.ToString("yyMMdd")
         PutBytes(data, LOADER_DATA_ADDRESS, System.Text.Encoding.ASCII.GetBytes(text.Substring(0, LOADER_DATA_LENGTH)))
     End Sub
 

@@ -152,6 +152,7 @@ Public Class DealerJobsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         DealerUi.ResetDealer()
+        Settings("DealerVersion") = False
     End Sub
 
     ''' <summary>Registers dealer 920001 on its first login, through the main window.</summary>
@@ -246,6 +247,7 @@ Public Class DealerJobsTests
         Next
         sound(34) = &H20
         File.WriteAllBytes(soundFile, sound)
+        Settings("DealerVersion") = True   ' the dealer edition, which writes the loader record
         Using unit As New StandIn
             Settings.ComPort = unit.PortName
             DealerUi.Run(Sub(ui)
@@ -261,6 +263,12 @@ Public Class DealerJobsTests
                              Assert.Contains(("920001" & Now.ToString("yyMMdd") & "1234567" & "70001").PadLeft(32), EngineRecord(unit))
                              Assert.StartsWith("70001" & vbTab & "920001", File.ReadAllText(DealerUi.DealerFile("920001")))
                              Assert.Equal("70001", Settings.LastSerialNumber)
+
+                             ' The loader record: this PC, the TIU address the send chose, today.
+                             Dim shown = GetData(ui)
+                             Assert.Equal(Environment.MachineName.PadRight(9).Substring(0, 9).Trim, shown("Loaded by PC"))
+                             Assert.Equal("4", shown("Loaded at Address"))
+                             Assert.Equal(Now.ToString("yy/MM/dd", Globalization.CultureInfo.InvariantCulture), shown("Loader Date"))
                          End Sub)
         End Using
     End Sub
