@@ -15,12 +15,14 @@ namespace FT_Prog.Tests
         public void Scan_lists_the_folders_chips_or_reports_none()
         {
             string output;
-            using (SimFolder.ThreeChips())
+            using (SimFolder sim = SimFolder.ThreeChips())
             {
+                sim.Chip("d", "AM", 0x41, "USB <-> Serial", "");
                 Assert.Equal(commandClass.SUCCESS, SimFolder.Run(out output, "scan"));
                 Assert.Contains("Device 0: FT232R, , ", output);
                 Assert.Contains("Device 1: FT2232H, USB <-> Serial Converter, ", output);
                 Assert.Contains("Device 2: FT4232H, USB <-> Serial Converter, ", output);
+                Assert.Contains("Device 3: FT232/245AM, USB <-> Serial Converter, ", output);
             }
             using (new SimFolder())
             {

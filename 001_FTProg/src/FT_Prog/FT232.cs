@@ -83,6 +83,12 @@ namespace FT_Prog
 
         public override bool ParseEEPROM(ushort[] dataRead)
         {
+            if (EEPROMBlank)
+            {
+                DefaultDevice();
+                return (true);	// return OK
+            }
+
             USB_Device_Descriptor.idVendor = dataRead[1].ToString("X4");
             USB_Device_Descriptor.idProduct = dataRead[2].ToString("X4");
             // VID_PID codes: 0 means the default vendor with DEFAULT_PID, 1 the default vendor
@@ -225,7 +231,7 @@ namespace FT_Prog
         public override bool ParseEEPROM(ushort[] dataRead)
         {
             // A blank EEPROM holds 0xffff words, so parsing it would yield vendor and product
-            // "FFFF" and garbage strings; defaults are loaded instead. The A class has no such
+            // "FFFF" and garbage strings; defaults are loaded instead. The A class has the same
             // check.
             if (EEPROMBlank)
             {
