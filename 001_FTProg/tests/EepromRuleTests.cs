@@ -78,6 +78,20 @@ namespace FT_Prog.Tests
         }
 
         [Fact]
+        public void FT4222H_writes_lowered_drives_keeps_the_debug_bits_and_the_QSPI_drive_without_a_serial_number()
+        {
+            FT4222H d = new FT4222H();
+            ushort[] image = d.DataEEPROM();
+            image[5] = 0x3F00;
+            image[6] = 0xC3FF;
+            Assert.True(d.ParseEEPROM(image));
+            d.Hardware_Specific.GPIO.GPIO0_Drive = "4mA";
+            ushort[] built = d.DataEEPROM();
+            Assert.Equal(0x3F00, built[5]);
+            Assert.Equal(0xC3FC, built[6]);
+        }
+
+        [Fact]
         public void Programming_writes_the_checksum_after_the_image()
         {
             using (SimFolder sim = SimFolder.ThreeChips())

@@ -854,7 +854,7 @@ namespace FT_Prog
             hardware_specific.GPIO.GPIO2_Drive = DRIVE_STRENGTH[Test];
             Test = (byte)((InputByte & GPIO_3_DRIVE) >> 6);
             hardware_specific.GPIO.GPIO3_Drive = DRIVE_STRENGTH[Test];
-            // The whole word is kept, and DataEEPROM ORs it back into word 6.
+            // The whole word is kept, and DataEEPROM ORs its debug bits back into word 6.
             Word0x06 = dataRead[0x06];
             // High byte: bits 2-3 are the charge-detect drive, bit 4 is the slave-select pull-up
             // and bit 5 is the slave-select pull-down.
@@ -972,7 +972,7 @@ namespace FT_Prog
             }
             else
             {
-                eeprom[5] &= 0xF7;
+                eeprom[5] &= 0xFFF7;
             }
 
             /* Word 0x06 - Hardware Specific */
@@ -984,8 +984,8 @@ namespace FT_Prog
             x |= (byte)((Hardware_Specific.QSPI.SlaveSelect_PullUp == true) ? SS_PULL_UP : 0);
             x |= (byte)((Hardware_Specific.QSPI.SlaveSelect_PullDown == true) ? SS_PULL_DOWN : 0);
             eeprom[6] |= (UInt16)(x << 8);
-            // Merges in the word 6 value saved by ParseEEPROM.
-            eeprom[0x06] |= Word0x06;
+            // Merges in the word 6 debug bits saved by ParseEEPROM.
+            eeprom[0x06] |= (UInt16)(Word0x06 & ((DBG_DRIVE | DBG_PULL_UP | DBG_PULL_DOWN) << 8));
 
             /* Word 0x07 - 0x09 - String Descriptors */
             int stringOffset = 14;
