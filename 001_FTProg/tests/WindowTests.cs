@@ -130,7 +130,9 @@ namespace FT_Prog.Tests
             using (SimFolder sim = SimFolder.ThreeChips())
             using (FTDIreprogrammer w = ScannedWindow())
             {
-                string path = sim.Template(new FT232R(), "Widget");
+                FT232R r = new FT232R();
+                r.USB_Config_Descriptor.MaxPower = 90;
+                string path = sim.Template(r, "Widget");
                 Assert.True(w.openTemplate(path));
                 Assert.Equal("Template: FT232R.xml", Tree(w).Nodes[3].Text);
                 Assert.Same(Tree(w).Nodes[3], Tree(w).SelectedNode);
@@ -149,6 +151,7 @@ namespace FT_Prog.Tests
                 Assert.True(t.isTemplate);
                 Assert.Equal("Widget", t.USB_String_Descriptors.Product_Description);
                 Assert.Equal("6010", t.USB_Device_Descriptor.idProduct);
+                Assert.Equal(90u, t.USB_Config_Descriptor.MaxPower);
                 Assert.NotNull(Find(Tree(w).Nodes[3], "Port_A"));
                 t.Hardware_Specific.Suspend_DBUS7 = true;
 

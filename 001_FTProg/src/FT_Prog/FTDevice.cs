@@ -294,8 +294,7 @@ namespace FT_Prog
  
             //USB config Descriptors 
             this.USB_Config_Descriptor.bmAttributes.RemoteWakeupEnabled = ft.USB_Config_Descriptor.bmAttributes.RemoteWakeupEnabled;
-            // MaxPower is not copied here. A copy keeps its own value, which is 0 unless the
-            // constructor set it.
+            this.USB_Config_Descriptor.MaxPower = ft.USB_Config_Descriptor.MaxPower;
             this.USB_Config_Descriptor.bmAttributes.SelfPowered = ft.USB_Config_Descriptor.bmAttributes.SelfPowered;
             this.USB_Config_Descriptor.bmAttributes.BusPowered = ft.USB_Config_Descriptor.bmAttributes.BusPowered;
             this.USB_Config_Descriptor.IOpullDown = ft.USB_Config_Descriptor.IOpullDown;
