@@ -327,15 +327,15 @@ namespace FT_Prog
         public bool IsProgrammed(FTDI d2xx)
         {
             // Reply buffer for the IS_PROGRAMMED query. Only byte 3 is examined.
-            byte[] xwc3 = new byte[4];
+            byte[] reply = new byte[4];
             if (!d2xx.IsOpen)
             {
                 return false;
             }
-            d2xx.VendorCmdGet(IS_PROGRAMMED, xwc3, (UInt16)xwc3.Length);
+            d2xx.VendorCmdGet(IS_PROGRAMMED, reply, (UInt16)reply.Length);
             // A nonzero byte 3 means the memory is already burned and cannot be written again, so
             // the user is warned and true is returned.
-            if (xwc3[3] != 0)
+            if (reply[3] != 0)
             {
                 MessageBox.Show("This FT4222 device has already been programmed, it is not possible to program this device again.", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 return true;
@@ -835,7 +835,7 @@ namespace FT_Prog
             Test = (byte)((InputByte & QSPI_SS_DRIVE) >> 4);
             hardware_specific.QSPI.SlaveSelect_Drive = DRIVE_STRENGTH[Test];
             // Bit 3 of the low byte of word 5 enables the serial number.
-            if ((dataRead[0x05] & 8) > 0)
+            if ((dataRead[0x05] & ENABLE_SERIAL_NUMBER) > 0)
             {
                 USB_String_Descriptors.SerialNumber_Enabled = true;
             }
@@ -865,22 +865,22 @@ namespace FT_Prog
             hardware_specific.QSPI.SlaveSelect_PullDown = (x & SS_PULL_DOWN) == SS_PULL_DOWN;
 
             /* Word 0x07 - 0x09 - String Descriptors */
-            int strings_length = 0;
-            int manufacturer_length = 0;
-            int product_desc_length = 0;
-            int serial_number_length = 0;
+            int stringEnd = 0;
+            int manufacturerPointer = 0;
+            int productPointer = 0;
+            int serialPointer = 0;
 
-            // The low byte holds a length in bytes, and halving it gives words. For example, 0x1A
-            // (26) becomes 13 words.
-            manufacturer_length = (dataRead[0x07] & 0xff) / 2;
-            product_desc_length = (dataRead[0x08] & 0xff) / 2;
-            serial_number_length = (dataRead[0x09] & 0xff) / 2;
+            // The low byte holds the string's byte address, and halving it gives its word address.
+            // For example, 0x1A (26) becomes word 13.
+            manufacturerPointer = (dataRead[0x07] & 0xff) / 2;
+            productPointer = (dataRead[0x08] & 0xff) / 2;
+            serialPointer = (dataRead[0x09] & 0xff) / 2;
 
-            // The three strings are packed one after another. strings_length carries the running
+            // The three strings are packed one after another. stringEnd carries the running
             // position, so they must be read in this order.
-            this.USB_String_Descriptors.Manufacturer = GetStringDescriptor(manufacturer_length, dataRead, ref strings_length);
-            this.USB_String_Descriptors.Product_Description = GetStringDescriptor(product_desc_length, dataRead, ref strings_length);
-            this.USB_String_Descriptors.SerialNumber = GetStringDescriptor(serial_number_length, dataRead, ref strings_length);
+            this.USB_String_Descriptors.Manufacturer = GetStringDescriptor(manufacturerPointer, dataRead, ref stringEnd);
+            this.USB_String_Descriptors.Product_Description = GetStringDescriptor(productPointer, dataRead, ref stringEnd);
+            this.USB_String_Descriptors.SerialNumber = GetStringDescriptor(serialPointer, dataRead, ref stringEnd);
             USB_String_Descriptors.SerialNumberPrefix = GetSerialNumberPrefix();
 
             /* Word 0x0A - Hardware Specific */
@@ -945,7 +945,7 @@ namespace FT_Prog
 
             /* Word 0x00 - FT4222H */
             eeprom[0] = (ushort) (Hardware_Specific.I2C.I2C_Slave_Address << 8);
-            eeprom[0] |= (UInt16)((Hardware_Specific.EnableSuspendOut == true) ? 0x01 : 0);
+            eeprom[0] |= (UInt16)((Hardware_Specific.EnableSuspendOut == true) ? ENABLE_SUSPEND_OUT : 0);
 
             /* Word 0x01 - USB Vendor ID */
             eeprom[1] = (UInt16)Int32.Parse(USB_Device_Descriptor.idVendor, System.Globalization.NumberStyles.HexNumber);
@@ -968,7 +968,7 @@ namespace FT_Prog
             eeprom[5] = (UInt16)(x << 8);
             if (USB_String_Descriptors.SerialNumber_Enabled)
             {
-                eeprom[5] |= (1 << 3);
+                eeprom[5] |= ENABLE_SERIAL_NUMBER;
             }
             else
             {
