@@ -124,7 +124,7 @@ namespace FT_Prog
         {
             for (int i = 0; i < CBUS_SIGNALS.Count; i++)
             {
-                CBUS cbus = (CBUS)CBUS_SIGNALS[i];
+                CBUS cbus = CBUS_SIGNALS[i];
                 if (cbus.Text == title)
                     return CBUS_SIGNALS[i].Index;
             }
@@ -139,7 +139,7 @@ namespace FT_Prog
         {
             for (int i = 0; i < CBUS_SIGNALS.Count; i++)
             {
-                CBUS cbus = (CBUS)CBUS_SIGNALS[i];
+                CBUS cbus = CBUS_SIGNALS[i];
                 if (cbus.Index == index)
                     return CBUS_SIGNALS[i].Text;
 
@@ -527,22 +527,22 @@ namespace FT_Prog
             #region CBUS Signals
             // Word 10 holds four 4-bit pin functions, lowest nibble first. Shifting left then
             // right by 12 isolates one nibble, e.g. 0x4321 << 12 truncates to 0x1000, then >> 12
-            // gives 1. The nibbles map to C0..C3 in that order despite the variable names.
-            ushort CBUS3 = (ushort)(dataRead[10] << 12);
-            CBUS3 = (ushort)(CBUS3 >> 12);
-            Hardware_Specific.IO_Controls.C0 = SearchIndexCBUS(CBUS3);
+            // gives 1. The nibbles map to C0..C3 in that order.
+            ushort c0 = (ushort)(dataRead[10] << 12);
+            c0 = (ushort)(c0 >> 12);
+            Hardware_Specific.IO_Controls.C0 = SearchIndexCBUS(c0);
 
-            ushort CBUS2 = (ushort)(dataRead[10] << 8);
-            CBUS2 = (ushort)(CBUS2 >> 12);
-            Hardware_Specific.IO_Controls.C1 = SearchIndexCBUS(CBUS2);
+            ushort c1 = (ushort)(dataRead[10] << 8);
+            c1 = (ushort)(c1 >> 12);
+            Hardware_Specific.IO_Controls.C1 = SearchIndexCBUS(c1);
 
-            ushort CBUS1 = (ushort)(dataRead[10] << 4);
-            CBUS1 = (ushort)(CBUS1 >> 12);
-            Hardware_Specific.IO_Controls.C2 = SearchIndexCBUS(CBUS1);
+            ushort c2 = (ushort)(dataRead[10] << 4);
+            c2 = (ushort)(c2 >> 12);
+            Hardware_Specific.IO_Controls.C2 = SearchIndexCBUS(c2);
 
-            ushort CBUS0 = dataRead[10];
-            CBUS0 = (ushort)(CBUS0 >> 12);
-            Hardware_Specific.IO_Controls.C3 = SearchIndexCBUS(CBUS0);
+            ushort c3 = dataRead[10];
+            c3 = (ushort)(c3 >> 12);
+            Hardware_Specific.IO_Controls.C3 = SearchIndexCBUS(c3);
 
             // Word 11 is used whole as the C4 function index, with no masking, so any set upper
             // bits make the lookup fall back to "TXDEN".
@@ -578,26 +578,26 @@ namespace FT_Prog
             ushort[] EEPROMcontent = new ushort[EEPROMSize];
             // Bit 14 (0x4000) is always set in word 0. ParseEEPROM does not read it, so it is not
             // kept in any setting and is rewritten on every build.
-            ushort ferrite_pulldown = 0x4000;
+            ushort word0 = 0x4000;
 
             if (Hardware_Specific.HighIO)
             {
-                ferrite_pulldown |= HIGH_CURRENT_IO;
+                word0 |= HIGH_CURRENT_IO;
             }
             if (Hardware_Specific.D2XX)
             {
-                ferrite_pulldown |= LOAD_D2XX_DRIVER;
+                word0 |= LOAD_D2XX_DRIVER;
             }
 
-            String FrmBase = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name.ToString();
+            String assemblyName = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name;
             if (Hardware_Specific.ExternalOscillator)
             {
                 // The command-line build sets the oscillator bit with no prompt. Every other build
                 // asks first, because the help text warns the chip becomes unusable without an
                 // oscillator fitted.
-                if (FrmBase.Equals("FT_PROG-CmdLine", StringComparison.OrdinalIgnoreCase))
+                if (assemblyName.Equals("FT_PROG-CmdLine", StringComparison.OrdinalIgnoreCase))
                 {
-                    ferrite_pulldown |= EXTERNAL_OSCILLATOR;
+                    word0 |= EXTERNAL_OSCILLATOR;
                 }
                 else
                 {
@@ -607,21 +607,21 @@ namespace FT_Prog
                     {
                         // 0xFFFD clears only bit 1, the EXTERNAL_OSCILLATOR bit, and keeps the
                         // other flags already set in this word.
-                        ferrite_pulldown &= 0xFFFD;
+                        word0 &= 0xFFFD;
                     }
                     else
                     {
-                        ferrite_pulldown |= EXTERNAL_OSCILLATOR;
+                        word0 |= EXTERNAL_OSCILLATOR;
                     }
                     Application.DoEvents();
                 }
             }
             else
             {
-                ferrite_pulldown &= 0xFFFD;
+                word0 &= 0xFFFD;
             }
 
-            EEPROMcontent[0] = ferrite_pulldown;
+            EEPROMcontent[0] = word0;
 
             // idVendor and idProduct are hex strings. A string that is not valid hex throws here,
             // before anything is programmed.

@@ -238,30 +238,29 @@ namespace FT_Prog
             byte0 |= 0x01;
 
             if (this.Hardware_Specific.HighIO)
-                byte0 |= 0x04;
+                byte0 |= HIGH_CURRENT_IO;
 
             if (this.Hardware_Specific.D2XX)
-                byte0 |= 0x08;
+                byte0 |= LOAD_D2XX_DRIVER;
 
-            string AssemblyName = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name.ToString();
+            string AssemblyName = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name;
             if (this.Hardware_Specific.ExternalOscillator)
             {
                 // The command-line build sets the oscillator bit without asking. Any other
                 // assembly shows a confirmation box first, so a data-building call can block on
                 // the user.
                 if (AssemblyName.Equals("FT_PROG-CmdLine"))
-                    byte0 |= 0x02;
+                    byte0 |= EXTERNAL_OSCILLATOR;
                 else
                 {
                     System.Windows.Forms.DialogResult dialogResult = System.Windows.Forms.MessageBox.Show("Are you sure that you wish to use an external oscillator?  "
                             + "\n\nPlease Note: Setting this bit without an external oscillator "
                             + "\nfitted to your design will render the device unusable. ", "Caution"
                             , System.Windows.Forms.MessageBoxButtons.OKCancel, System.Windows.Forms.MessageBoxIcon.Warning);
-                    string stringBuilder = dialogResult.ToString();
 
                     // The result is compared as its enum name, so only Cancel clears the bit. OK,
                     // or any other result, sets it.
-                    if (stringBuilder == "Cancel")
+                    if (dialogResult.ToString() == "Cancel")
                     {
                         // Clearing bit 0x02 with mask 0xFFFD leaves every other option bit in word
                         // 0 as it was and drops only the external oscillator flag.
@@ -269,7 +268,7 @@ namespace FT_Prog
                     }
                     else
                     {
-                        byte0 |= 0x02;
+                        byte0 |= EXTERNAL_OSCILLATOR;
                     }
                     System.Windows.Forms.Application.DoEvents();
                 }
@@ -311,21 +310,21 @@ namespace FT_Prog
 		public override byte ProgramDevice(FTDI d2xx)
 		{
 			UInt16[] eeData = this.DataEEPROM();
-			byte ftStatus = 0;
+			byte latency = 0;
 			Boolean Programmed;
 
 			// Word 1 is the vendor ID and word 2 the product ID. If either is zero nothing is
 			// written and the method returns 7.
 			if (eeData[0x01] != 0 && eeData[0x02] != 0)
 			{
-				d2xx.GetLatency(ref ftStatus);
+				d2xx.GetLatency(ref latency);
 				d2xx.SetLatency(0x77);
 				// Checksum location 0x3F, the same value the constructors set.
 				Programmed = ProgramEEPROM(d2xx, eeData, 0x3F); 
 
-				// ftStatus is reused to hold the latency read before programming. It is put back
-				// whether or not programming succeeded.
-				d2xx.SetLatency(ftStatus);
+				// The latency read before programming is put back whether or not programming
+				// succeeded.
+				d2xx.SetLatency(latency);
 
 				if (Programmed)
 				{
