@@ -906,12 +906,12 @@ namespace FT_Prog {
 
     // BM DEVICE INSTANCE DATA
     // TPRDRV
-    ushort TPRDRV = (ushort)((dataRead[11] & (ushort)0x18) >> 3);
-    if (TPRDRV < 4) {
-      Hardware_Specific.TPRDRV = TPRDRV;
+    ushort tprdrv = (ushort)((dataRead[11] & TPRDRV) >> 3);
+    if (tprdrv < 4) {
+      Hardware_Specific.TPRDRV = tprdrv;
     }
     else {
-      Hardware_Specific.TPRDRV = (ushort)0;
+      Hardware_Specific.TPRDRV = 0;
     }
     // index is shared by the three GetStringDescriptor calls and advances through them, so
     // manufacturer, description and serial must be read in this order.
