@@ -1017,11 +1017,11 @@ namespace FT_Prog
 
             // Bit 0x80 is always set, whatever the power mode, and self power adds 0x40. A
             // self-powered device therefore writes 0xC0, which is the pair GetUSBConfig looks for.
-            temp |= 0x0080;
+            temp |= BUS_POWERED;
             if (USB_Config_Descriptor.bmAttributes.RemoteWakeupEnabled)
-                temp |= 0x0020;
+                temp |= USB_REMOTE_WAKEUP;
             if (USB_Config_Descriptor.bmAttributes.SelfPowered)
-                temp |= 0x0040;
+                temp |= SELF_POWERED;
 
             // Convert.ToUInt16 throws OverflowException above 65535. Odd values lose 1 mA when
             // halved, so 101 is stored as 50 and reads back as 100.
@@ -1039,11 +1039,11 @@ namespace FT_Prog
             // Only bits 0x04 and 0x08 are updated. The clear masks 0xFB and 0xF7 also zero the
             // high byte of dataToWrite.
             if (USB_Config_Descriptor.IOpullDown)
-                dataToWrite |= (ushort)(0x0004);
+                dataToWrite |= PULL_DOWN_IN_USB_SUSPEND;
             else
                 dataToWrite &= (ushort)(0x00FB);
             if (USB_String_Descriptors.SerialNumber_Enabled)
-                dataToWrite |= (ushort)(0x0008);
+                dataToWrite |= ENABLE_SERIAL_NUMBER;
             else
                 dataToWrite &= (ushort)(0x00F7);
         }
