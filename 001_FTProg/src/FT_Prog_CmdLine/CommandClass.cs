@@ -210,7 +210,7 @@ namespace FT_Prog_CmdLine
                 {
                     // Matching is case-insensitive, so "SCAN" and "scan" both work, as the help
                     // text assumes.
-                    switch (arguments[argumentsEaten].ToString().ToLower())
+                    switch (arguments[argumentsEaten].ToLower())
                     {
                         case "scan":
 
@@ -296,7 +296,7 @@ namespace FT_Prog_CmdLine
                         // An unknown token is skipped so the rest of the line still runs, but the
                         // INVALID_CMD status stays only if no later command overwrites it.
                         default:
-                            Console.Write(arguments[argumentsEaten].ToString().ToLower() + " is not a recognized command.\n");
+                            Console.Write(arguments[argumentsEaten].ToLower() + " is not a recognized command.\n");
                             argumentsEaten++;
                             status = INVALID_CMD;
                             break;
@@ -549,7 +549,7 @@ namespace FT_Prog_CmdLine
                 }
             }
             Console.WriteLine("Finished Programming\n");
-            return 0;
+            return SUCCESS;
         }
 
         int eraseCommandHandler(string[] arguments)

@@ -27,8 +27,7 @@ namespace FT_Prog_CmdLine
             {
                 Console.WriteLine(ex.ToString());
             }
-            // Same value as commandClass.APP_ERROR.
-            return 9;
+            return commandClass.APP_ERROR;
             
         }
     }
