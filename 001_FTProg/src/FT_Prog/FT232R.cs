@@ -747,14 +747,14 @@ namespace FT_Prog
             }
             #endregion
 
-            // String descriptors are packed from word 12 (0x0C) onward. ProductVal is advanced
+            // String descriptors are packed from word 12 (0x0C) onward. stringAddress is advanced
             // past each string, so the order Manufacturer, Description, Serial must match the
             // order ParseEEPROM reads them back.
-            int ProductVal = 0x00000C;
-            SetStringDescriptor(USB_String_Descriptors.Manufacturer, ref EEPROMcontent, ref ProductVal, 7, true);
-            SetStringDescriptor(USB_String_Descriptors.Product_Description, ref EEPROMcontent, ref ProductVal, 8, true);
+            int stringAddress = 0x00000C;
+            SetStringDescriptor(USB_String_Descriptors.Manufacturer, ref EEPROMcontent, ref stringAddress, 7, true);
+            SetStringDescriptor(USB_String_Descriptors.Product_Description, ref EEPROMcontent, ref stringAddress, 8, true);
             if (USB_String_Descriptors.SerialNumber_Enabled)
-                SetStringDescriptor(USB_String_Descriptors.SerialNumber, ref EEPROMcontent, ref ProductVal, 9, true);
+                SetStringDescriptor(USB_String_Descriptors.SerialNumber, ref EEPROMcontent, ref stringAddress, 9, true);
             // The checksum must be computed last, after every word is filled in, because it covers
             // the whole image up to ChecksumLocation.
             CalculateChecksum(EEPROMcontent);

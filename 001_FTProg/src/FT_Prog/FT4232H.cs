@@ -547,35 +547,35 @@ namespace FT_Prog
                 return true;
             }
 
-            // Interpret the cbus configuration
-            ushort cBus0 = (ushort)((dataRead[0] & 0x0008) >> 3);
+            // Word 0 holds one VCP bit per port
+            ushort vcpA = (ushort)((dataRead[0] & 0x0008) >> 3);
             // VCP and D2XX are always set as opposites here. Only VCP is written back by
             // DataEEPROM, so D2XX on its own has no effect on the image.
-            if (cBus0 == 0x01) {
+            if (vcpA == 0x01) {
                 Hardware_Specific.Port_A.VCP = true;
                 Hardware_Specific.Port_A.D2XX = false;
             } else {
                 Hardware_Specific.Port_A.VCP = false;
                 Hardware_Specific.Port_A.D2XX = true;
             }
-            ushort cBus2 = (ushort)((dataRead[0] & 0x0080) >> 7);
-            if (cBus2 == 0x01) {
+            ushort vcpC = (ushort)((dataRead[0] & 0x0080) >> 7);
+            if (vcpC == 0x01) {
                 Hardware_Specific.Port_C.VCP = true;
                 Hardware_Specific.Port_C.D2XX = false;
             } else {
                 Hardware_Specific.Port_C.VCP = false;
                 Hardware_Specific.Port_C.D2XX = true;
             }
-            ushort cBus5 = (ushort)((dataRead[0] & 0x0800) >> 11);
-            if (cBus5 == 0x01) {
+            ushort vcpB = (ushort)((dataRead[0] & 0x0800) >> 11);
+            if (vcpB == 0x01) {
                 Hardware_Specific.Port_B.VCP = true;
                 Hardware_Specific.Port_B.D2XX = false;
             } else {
                 Hardware_Specific.Port_B.VCP = false;
                 Hardware_Specific.Port_B.D2XX = true;
             }
-            ushort cBus7 = (ushort)((dataRead[0] & 0x8000) >> 15);
-            if (cBus7 == 0x01) {
+            ushort vcpD = (ushort)((dataRead[0] & 0x8000) >> 15);
+            if (vcpD == 0x01) {
                 Hardware_Specific.Port_D.VCP = true;
                 Hardware_Specific.Port_D.D2XX = false;
             } else {
@@ -750,7 +750,7 @@ namespace FT_Prog
             }
 
             /* Parse the Device String Descriptors to get the Serial Number etc. */
-            int RawDataControlBlockSize = 0;
+            int stringEnd = 0;
 
             int manuPointer = 0;
             int prodDescPointer = 0;
@@ -769,9 +769,9 @@ namespace FT_Prog
                 serialPointer = GetStringPointer(dataRead[0x09]);
             }
 
-            USB_String_Descriptors.Manufacturer = GetStringDescriptor(manuPointer, dataRead, ref RawDataControlBlockSize);
-            USB_String_Descriptors.Product_Description = GetStringDescriptor(prodDescPointer, dataRead, ref RawDataControlBlockSize);
-            USB_String_Descriptors.SerialNumber = GetStringDescriptor(serialPointer, dataRead, ref RawDataControlBlockSize);
+            USB_String_Descriptors.Manufacturer = GetStringDescriptor(manuPointer, dataRead, ref stringEnd);
+            USB_String_Descriptors.Product_Description = GetStringDescriptor(prodDescPointer, dataRead, ref stringEnd);
+            USB_String_Descriptors.SerialNumber = GetStringDescriptor(serialPointer, dataRead, ref stringEnd);
             USB_String_Descriptors.SerialNumberPrefix = GetSerialNumberPrefix();
 
             return true;
