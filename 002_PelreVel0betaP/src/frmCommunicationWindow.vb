@@ -24,7 +24,7 @@ Public Class frmCommunicationWindow
 
     Dim m_EngineSerialPortAccess As New class_EngineSerialPort
     Dim m_errorMsg As String = ""
-    Dim m_stateRetryCount As Integer = 3
+    Dim m_stateRetryCount As Integer = RETRY_COUNT
     Dim m_PresentState As STATE_MACHINE = STATE_MACHINE.OPEN_PORT_STATE
 
 

@@ -334,7 +334,7 @@ Public Class frmGettingEEDataFromRemote
                 m_PresentState = STATE_MACHINE.CANCEL_STATE
             Else
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
             End If
         Else
             ' A box with only an OK button can only return Ok, so this path always cancels.

@@ -172,7 +172,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("X0", " okay") 'Stop DCS Scan data
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 Catch ex As Exception
                     ' The states below share one retry pattern. Each success resets
@@ -211,7 +211,7 @@ Partial Public Class frmSendingMfgDataToEngine
                         m_PresentState = STATE_MACHINE.CANCEL_STATE
                     Else
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         lblEngineState.Text = "Found"
 
 
@@ -247,7 +247,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("y" + m_engineAddress, " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -265,7 +265,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SetSCSMode()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_THROTTLE_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -283,7 +283,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("s0000", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_VOLUME_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -301,7 +301,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("v0000", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_LIGHTS_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -319,7 +319,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("aa0", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_QUALITY_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -341,7 +341,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' TIU and the engine.
                     If LQuality >= 95 Then
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
                     Else
                         MsgBox("Critical Error.  Unable to continue" + vbCrLf + vbCrLf + _
@@ -349,7 +349,7 @@ Partial Public Class frmSendingMfgDataToEngine
                                "Try to improve the Engine on the track and retry.", _
                                MsgBoxStyle.Exclamation)
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.PREP_FOR_GET_PORTS_STATE
                     End If
 
@@ -369,7 +369,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.TIULongAddressSupport()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -387,7 +387,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.TIUExtendedAddressSupport()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.GET_ENGINE_TYPE_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -405,7 +405,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.GetEngineType()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
                     m_PresentState = STATE_MACHINE.ADDRESS_SUPPORT_COMPATABILITY_STATE
                 Catch ex As Exception
@@ -445,7 +445,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.PREP_FOR_READ_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -464,7 +464,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
 
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
 
                 lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString + "   (" + Hex(Block_base_index).Trim.PadLeft(4, "0"c) + ")"
                 m_PresentState = STATE_MACHINE.PREP_FOR_DATA_READ_STATE
@@ -511,7 +511,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -529,7 +529,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     MergeMfgData()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -547,7 +547,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("Lf", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.PREP_FOR_ERASE_AND_WRITE_SECTOR_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -565,7 +565,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 ' to normal programming mode instead of moving to another sector.
                 PresentSector = 0
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
                 ' Each write run gets three whole-sector attempts, and each state within it gets
                 ' three tries.
                 SectorRetryCount = 3
@@ -584,7 +584,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.EraseAndVerifySector(PresentSector)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -609,7 +609,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' m_stateRetryCount.
                     If LResult = "Success" Then
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.WRITE_SECTOR_DATA_STATE
                     End If
                     'stay in this state if no response.
@@ -641,7 +641,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 Dim_byteCharArray_index += BLOCK_SIZE
                 If Dim_byteCharArray_index >= Dim_byteCharArray_prior_index Then
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_WRITE_SECTOR_RESPONSE_STATE
                 End If
                 'stay in this state until we find the end of the data structure
@@ -651,7 +651,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
                     m_EngineSerialPortAccess.CheckWriteSectorResponse()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
 
                     lblStatus.Text = "Verifing Sector " + PresentSector.ToString + " from Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
@@ -673,7 +673,7 @@ Partial Public Class frmSendingMfgDataToEngine
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             pbSendData.Value = 0
                             ' Puts the total bar back to the end of the read half. For example, a
                             ' Maximum of 8193 gives 8193 / 2 - 1 = 4095.5, which CInt rounds to
@@ -706,7 +706,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.VerifyWriteSector(PresentSector, m_EngineSerialPortAccess.m_byteCharArray)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
                 Catch ex As Exception
 
@@ -723,7 +723,7 @@ Partial Public Class frmSendingMfgDataToEngine
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             pbSendData.Value = 0
                             pbSendDataTotal.Value = CInt((pbSendDataTotal.Maximum / 2) - 1)
                             m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
@@ -745,7 +745,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("Lc", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_3RD_TIME_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -763,7 +763,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SetSCSMode()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SEND_STARTUP_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -782,7 +782,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("u4", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SEND_FEATURE_RESET_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
@@ -806,7 +806,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
                     lblProgress.Text = "100% Complete"
                 Catch ex As Exception
@@ -825,7 +825,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("X1", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.APPEND_TO_FILE_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message

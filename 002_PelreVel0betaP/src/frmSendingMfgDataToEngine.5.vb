@@ -112,7 +112,7 @@ Partial Public Class frmSendingMfgDataToEngine
             Else
                 m_errorMsg = ""
                 ' Gives the failed state three more attempts after the user chooses to retry.
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
                 Return
             End If
         Else

@@ -117,11 +117,7 @@ Partial Public Class frmSendingMfgDataToEngine
     Const RETRY_COUNT As Integer = 3    'Number of retries
 
     Private m_errorMsg As String = ""           'Holds any returned errors (empty when all is well)
-    ''' <summary>
-    ''' This starts at 3 like RETRY_COUNT but is its own literal, so changing RETRY_COUNT does not
-    ''' change the state machine's retry budget.
-    ''' </summary>
-    Private m_stateRetryCount As Integer = 3    'Will allow the state machine to retry any number of times
+    Private m_stateRetryCount As Integer = RETRY_COUNT    'Will allow the state machine to retry any number of times
     ''' <summary>
     ''' With this starting value, a new form begins by preparing the port search rather than partway
     ''' through a transfer.

@@ -324,7 +324,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("X0", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.CHECK_FOR_ENGINES_STATE
 
@@ -374,7 +374,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         m_PresentState = STATE_MACHINE.CANCEL_STATE
                     Else
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         lblEngineState.Text = "Found"
                         ' The shown address is one less than the stored address when the stored
@@ -414,7 +414,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("y" & m_engineAddress, " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_STATE
 
@@ -443,7 +443,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SetSCSMode()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_THROTTLE_STATE
 
@@ -475,7 +475,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("s0000", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_VOLUME_STATE
 
@@ -503,7 +503,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("v0000", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_LIGHTS_STATE
 
@@ -532,7 +532,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("aa0", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.SET_QUALITY_STATE
 
@@ -565,7 +565,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     If retCode >= 95 Then
 
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         m_PresentState = STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
 
@@ -576,7 +576,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                         'Reset for retry on a different track
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         'Move to the prep for get ports state.
                         m_PresentState = STATE_MACHINE.PREP_FOR_GET_PORTS_STATE
@@ -607,7 +607,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.TIULongAddressSupport()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
 
@@ -636,7 +636,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.TIUExtendedAddressSupport()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.GET_ENGINE_TYPE_STATE
 
@@ -664,7 +664,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 Try
                     m_EngineSerialPortAccess.GetEngineType()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
 
                     If m_EngineSerialPortAccess.m_PS3 = True Then       'Set PS3 Engine type in the sound file.
@@ -763,7 +763,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.EngineMemorySize()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     lblEngineMemory.Text = m_EngineSerialPortAccess.m_engineMemorySize
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
 
@@ -828,7 +828,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.TransferMfgData(m_MELMEZASoundFileAccess.m_dataCharSet)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
 
                     ' Only the dealer version sends loader data. Both paths then continue with the
@@ -867,7 +867,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.InsertLoaderData(m_MELMEZASoundFileAccess.m_dataCharSet)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.TRANSFER_ODOMETER_DATA_STATE
 
@@ -899,7 +899,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.TransferOdometerData(m_MELMEZASoundFileAccess.m_dataCharSet)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Move to the transfer Chrono data state next.
                     m_PresentState = STATE_MACHINE.TRANSFER_CHRONOMETER_DATA_STATE
@@ -931,7 +931,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.TransferChronoData(m_MELMEZASoundFileAccess.m_dataCharSet)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Move to the merge data state next.
                     m_PresentState = STATE_MACHINE.MERGE_NEW_MFG_DATA_STATE
@@ -962,7 +962,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     MergeMfgData()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Move to the calculate checksum state next.
                     m_PresentState = STATE_MACHINE.CALCULATE_CHECKSUM_STATE
@@ -994,7 +994,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.CalculateChecksumData(m_MELMEZASoundFileAccess.m_dataCharSet)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     If m_EngineSerialPortAccess.m_PS3 = True Then
                         ' Cleared before the EIS reads, so the boiler size check in
@@ -1038,7 +1038,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     'Move to the read normal test fields command state next.
                     m_PresentState = STATE_MACHINE.READ_EIS_FIELD_STATE
 
@@ -1070,7 +1070,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     'Move to the set fast programming mode state next.
                     m_PresentState = STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
 
@@ -1101,7 +1101,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("Lf", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
 
                     ' Only 1 MB engines get the flash type check before erasing. All other sizes
@@ -1264,7 +1264,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 lblLoadTime.Text = estimateLoadTime.ToString & " MINUTES" & "   ( " & timeCountNew.ToShortTimeString & " )"
 
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
 
                 retryLevel = 3  'Count down for when to use normal send speed
 
@@ -1295,7 +1295,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' A failed erase is repeated on the next tick under the usual three-try count.
                     m_EngineSerialPortAccess.EraseAndVerifySector(sectorIndex)      'Erase command
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     m_PresentState = STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE
 
@@ -1348,7 +1348,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
 
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         'Move to the write sector data block state next.
                         m_PresentState = STATE_MACHINE.WRITE_SECTOR_DATA_STATE
@@ -1373,7 +1373,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
 
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         'Move to the complete erase data and write sector state next.
                         m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
@@ -1433,7 +1433,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 If sendAddress >= sendEndAddress Then
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'All bytes have been sen so move to the check command response state next.
                     m_PresentState = STATE_MACHINE.CHECK_WRITE_SECTOR_RESPONSE_STATE
@@ -1454,7 +1454,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.CheckWriteSectorResponse()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
 
                     'Move to the verify sector state next.
@@ -1484,7 +1484,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                             'Give slower retrys of sending commands (Command sending problems may occur from the odd speed)
                             'Reset the error counters
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
 
                             ' Only retryLevel 2 or 1 can reach this point, because 0 was handled
                             ' just above.
@@ -1533,7 +1533,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.VerifyWriteSector(sectorIndex, m_MELMEZASoundFileAccess.m_dataCharSet)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Move to the complete erase and write sector state next.
                     m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
@@ -1558,7 +1558,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                             'Move to the erase sector state next.
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
                         End If
                     End If
@@ -1646,13 +1646,13 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     If ho_EEBaseAddress > 255 Then        'Done when the last address is done
                         ho_EEBaseAddress = 0
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
 
                         'Move to the set normal mode state next.
                         m_PresentState = STATE_MACHINE.SET_NORMAL_PROGRAMMING_MODE_STATE
                     Else
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                     End If
                 Catch ex As Exception
 
@@ -1685,7 +1685,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("Lc", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Go erase the parameter sectors for the HO and O 18/6 engines only.
                     If m_EngineSerialPortAccess.m_HO_S Or m_EngineSerialPortAccess.m_3V_O_G Or _
@@ -1732,7 +1732,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     End Select
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     'Go set the working address.
                     m_PresentState = STATE_MACHINE.SET_WORKING_ADDRESS_2_STATE
 
@@ -1766,7 +1766,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("y" & m_engineAddress, " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Move to the set SCS mode state next.
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_2_STATE
@@ -1796,7 +1796,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SetSCSMode()
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Move to the send startup state next.
                     m_PresentState = STATE_MACHINE.SEND_STARTUP_STATE
@@ -1826,7 +1826,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("u4", " okay")     'Send the shutdown command in case the engine is in startup
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Move to the send feature reset state next.
                     m_PresentState = STATE_MACHINE.SEND_FEATURE_RESET_STATE
@@ -1861,7 +1861,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.m_comPort.ReadTimeout = 500
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Move to the set TIU scan enable state next.
                     m_PresentState = STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
@@ -1894,7 +1894,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     m_EngineSerialPortAccess.SendAndResponseLine("X1", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     'Move to the append to file state next.
                     m_PresentState = STATE_MACHINE.APPEND_TO_FILE_STATE

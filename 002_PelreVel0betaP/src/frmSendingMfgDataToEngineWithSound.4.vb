@@ -95,7 +95,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
             Else
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
             End If
         Else
             ' This box shows only an OK button, so this branch always moves to CANCEL_STATE.

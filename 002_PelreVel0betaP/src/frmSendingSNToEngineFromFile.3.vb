@@ -182,7 +182,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     '*    this must be disabled before sending any data to the port
                     m_EngineSerialPortAccess.SendAndResponseLine("X0", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_FOR_ENGINES_STATE
 
                 Catch ex As Exception
@@ -226,7 +226,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                         m_PresentState = STATE_MACHINE.CANCEL_STATE
                     Else
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         lblEngineState.Text = "Found"
                         ' The displayed address is one less than the raw one when the raw value is
                         ' above 1: a raw "5" shows as "4", while "1" stays "1". IIf evaluates both
@@ -257,7 +257,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     '* Set the working address
                     m_EngineSerialPortAccess.SendAndResponseLine("y" & m_engineAddress, " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -273,7 +273,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     Call m_EngineSerialPortAccess.SetSCSMode()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_THROTTLE_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -291,7 +291,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("s0000", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_VOLUME_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -309,7 +309,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("v0000", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_LIGHTS_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -327,7 +327,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("aa0", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_QUALITY_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -350,7 +350,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     ' cancelling.
                     If quallevel >= 95 Then
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.GET_ENGINE_TYPE_STATE
                     Else
                         MsgBox("Critical Error.  Unable to continue" & vbNewLine & vbNewLine &
@@ -358,7 +358,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                                "Try to improve the Engine on the track and retry.",
                                 MsgBoxStyle.Exclamation)
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.PREP_FOR_GET_PORTS_STATE
                     End If
                 Catch ex As Exception
@@ -378,7 +378,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     Call m_EngineSerialPortAccess.GetEngineType()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType ' do this in case it wasn't displayed before.
                     m_PresentState = STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
                 Catch ex As Exception
@@ -396,7 +396,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     Call m_EngineSerialPortAccess.TIULongAddressSupport()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -414,7 +414,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     Call m_EngineSerialPortAccess.TIUExtendedAddressSupport()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -433,7 +433,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     lblEngineMemory.Text = m_EngineSerialPortAccess.m_engineMemorySize
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.PREP_FOR_READ_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -452,7 +452,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 pnlShowData.Visible = True
                 lblStatus.Text = "Getting the SN Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
                 m_PresentState = STATE_MACHINE.READ_MFG_DATA_STATE
 
 
@@ -470,7 +470,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     ' Read the Engine ID
                     m_EngineSerialPortAccess.ReadDataString(7634, 262, strData)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.DISPLAY_MFG_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -500,7 +500,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 txtSoundFilename.Text = Mid(strData, 199, 32).Trim
                 txtCustomerName.Text = Mid(strData, 248, 15).Trim
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
                 m_PresentState = STATE_MACHINE.READ_LOADER_DATA_STATE
                 Me.Update()
 
@@ -516,7 +516,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     ' Read the touched settings
                     m_EngineSerialPortAccess.ReadDataString(6480, 26, strData)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.DISPLAY_LOADER_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -542,7 +542,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
                     txtLoaderDate.Text = Mid(strData, 12, 2) & "/" & Mid(strData, 14, 2) & "/" & Mid(strData, 16, 2)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.READ_DSP_CODE_DATA_STATE
                 Catch ex As Exception
                     ' This replaces m_errorMsg rather than appending to it, so the message holds
@@ -562,7 +562,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     Call m_EngineSerialPortAccess.ReadDSPCodeData(strData)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.DISPLAY_DSP_CODE_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -581,7 +581,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 ' ********************************************
 
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
 
                 m_PresentState = STATE_MACHINE.SET_SCS_MODE_2ND_TIME_STATE
 
@@ -594,7 +594,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     Call m_EngineSerialPortAccess.SetSCSMode()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SEND_STARTUP_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -611,7 +611,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("u4", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SEND_FEATURE_RESET_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
@@ -631,7 +631,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     m_EngineSerialPortAccess.SendAndResponseLine("F0", " okay")
                     m_EngineSerialPortAccess.m_comPort.ReadTimeout = 500
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SCAN_ENABLE_STATE
                     lblProgress.Text = "100% Complete"
                 Catch ex As Exception
@@ -650,7 +650,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("X1", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.COMPLETE_STATE
                     System.Media.SystemSounds.Exclamation.Play() ' Beep !
                 Catch ex As Exception

@@ -27,7 +27,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 m_PresentState = STATE_MACHINE.CANCEL_STATE
             Else
                 m_errorMsg = "" 'Clear the error to act as a retry.
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
             End If
 
         Else

@@ -174,7 +174,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("X0", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 Catch ex As Exception
                     ' Shared retry rule: each failure appends its message and uses up one of three
@@ -214,7 +214,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                         m_PresentState = STATE_MACHINE.CANCEL_STATE
                     Else
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         lblEngineState.Text = "Found"
                         ' The display value is one less than the address sent to the TIU when that
                         ' address is above 1. For example 5 is shown as 4, while 0 and 1 are shown
@@ -241,7 +241,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     ' Sends the raw address, not the display value.
                     m_EngineSerialPortAccess.SendAndResponseLine("y" & m_engineAddress, " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -259,7 +259,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SetSCSMode()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_THROTTLE_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -278,7 +278,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("s0000", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_VOLUME_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -297,7 +297,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("v0000", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_LIGHTS_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -316,7 +316,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("aa0", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_QUALITY_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -340,7 +340,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     ' reuses the saved port.
                     If quality >= 95 Then
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.GET_ENGINE_TYPE_STATE
                     Else
                         MsgBox("Critical Error.  Unable to continue" & vbCrLf & vbCrLf & _
@@ -348,7 +348,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                                "Try to improve the Engine on the track and retry.", _
                                MsgBoxStyle.Exclamation)
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.PREP_FOR_GET_PORTS_STATE
                     End If
                 Catch ex As Exception
@@ -368,7 +368,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.GetEngineType()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
                     m_PresentState = STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
                 Catch ex As Exception
@@ -388,7 +388,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.TIULongAddressSupport()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -407,7 +407,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.TIUExtendedAddressSupport()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -428,7 +428,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
                     lblEngineMemory.Text = m_EngineSerialPortAccess.m_engineMemorySize
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.PREP_FOR_READ_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -446,7 +446,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 lblLoadTime.Text = "2 MINUTES."
 
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
 
                 ' readLocation is shown as at least four hex digits, for example 256 gives "0100".
                 lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & _
@@ -465,7 +465,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     ' block read of the sector.
                     m_EngineSerialPortAccess.ReadDataString(7634, 262, readMfgData)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.PREP_FOR_DATA_READ_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -519,7 +519,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     End If
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
                     m_stateRetryCount -= 1
@@ -537,7 +537,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     MergeMfgData()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -557,7 +557,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     ' Fast mode stays on until SET_NORMAL_PROGRAMMING_MODE_STATE sends "Lc".
                     m_EngineSerialPortAccess.SendAndResponseLine("Lf", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.PREP_FOR_ERASE_AND_WRITE_SECTOR_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -576,7 +576,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 ' Only sector 0 is erased, written and verified in this sequence.
                 sectorNumber = 0
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
                 retryRateCount = 3
                 pbSendData.Value = 0
 
@@ -592,7 +592,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     Me.Cursor = Cursors.WaitCursor
                     m_EngineSerialPortAccess.EraseAndVerifySector(sectorNumber)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -623,7 +623,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     ' command is sent again on the next tick.
                     If tiuResponse = "Success" Then
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.WRITE_SECTOR_DATA_STATE
                     End If
                 Catch ex As Exception
@@ -655,7 +655,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 ' the engine's reply to the whole sector checked.
                 If curLocation >= lastLocation Then
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_WRITE_SECTOR_RESPONSE_STATE
                 End If
 
@@ -665,7 +665,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     Me.Cursor = Cursors.WaitCursor
                     m_EngineSerialPortAccess.CheckWriteSectorResponse()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
                     lblStatus.Text = "Verifing Sector " & sectorNumber.ToString & _
                                      " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
@@ -683,7 +683,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             pbSendData.Value = 0
                             ' Moves the total bar back to about the end of the read phase, so the
                             ' repeated write counts again from the halfway point.
@@ -716,7 +716,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     Me.Cursor = Cursors.WaitCursor
                     m_EngineSerialPortAccess.VerifyWriteSector(sectorNumber, m_EngineSerialPortAccess.m_byteCharArray)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
@@ -729,7 +729,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             pbSendData.Value = 0
                             pbSendDataTotal.Value = (pbSendDataTotal.Maximum / 2) - 1
                             m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
@@ -753,7 +753,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("Lc", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.APPEND_TO_FILE_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message

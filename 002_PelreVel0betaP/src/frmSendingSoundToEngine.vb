@@ -248,7 +248,7 @@ Public Class frmSendingSoundToEngine
                     ' them on success. Otherwise the next state would start with fewer retries and
                     ' old messages.
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 Catch ex As Exception
 
@@ -295,7 +295,7 @@ Public Class frmSendingSoundToEngine
 
                     Else
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         lblEngineState.Text = "Found"
                         ' The address shown is one less than the raw address when that is above 1,
                         ' so a raw "5" is shown as 4. The raw value is still what is sent with the
@@ -324,7 +324,7 @@ Public Class frmSendingSoundToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("y" & m_engineAddress, " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_STATE
 
                 Catch ex As Exception
@@ -343,7 +343,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.SetSCSMode()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_THROTTLE_STATE
 
                 Catch ex As Exception
@@ -365,7 +365,7 @@ Public Class frmSendingSoundToEngine
                     ' its own retries, before the connection quality is checked.
                     m_EngineSerialPortAccess.SendAndResponseLine("s0000", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_VOLUME_STATE
 
                 Catch ex As Exception
@@ -383,7 +383,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("v0000", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_LIGHTS_STATE
 
                 Catch ex As Exception
@@ -401,7 +401,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("aa0", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_QUALITY_STATE
 
                 Catch ex As Exception
@@ -424,7 +424,7 @@ Public Class frmSendingSoundToEngine
                     ' full TIU search, with the instructions shown again.
                     If qualityLevel >= 95 Then
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
                     Else
                         MsgBox("Critical Error.  Unable to continue" _
@@ -434,7 +434,7 @@ Public Class frmSendingSoundToEngine
                                "Try to improve the Engine on the track and retry.", _
                                MsgBoxStyle.Exclamation)
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.PREP_FOR_GET_PORTS_STATE
                     End If
 
@@ -453,7 +453,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.TIULongAddressSupport()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
 
                 Catch ex As Exception
@@ -471,7 +471,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.TIUExtendedAddressSupport()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.GET_ENGINE_TYPE_STATE
 
                 Catch ex As Exception
@@ -490,7 +490,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.GetEngineType()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
                     If m_EngineSerialPortAccess.m_PS3 Then
                         ' This runs only for PS3 engines, in a state that always comes before the
@@ -585,7 +585,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.EngineMemorySize()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     lblEngineMemory.Text = m_EngineSerialPortAccess.m_engineMemorySize
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
 
@@ -639,7 +639,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.TransferMfgData(m_MELMEZASoundFileAccess.m_dataCharSet)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     ' Dealer builds add one state that writes loader data before the odometer
                     ' transfer.
                     If My.Settings.DealerVersion Then
@@ -666,7 +666,7 @@ Public Class frmSendingSoundToEngine
                     m_EngineSerialPortAccess.InsertLoaderData(m_MELMEZASoundFileAccess.m_dataCharSet)
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.TRANSFER_ODOMETER_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg _
@@ -684,7 +684,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.TransferOdometerData(m_MELMEZASoundFileAccess.m_dataCharSet)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.TRANSFER_CHRONOMETER_DATA_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg _
@@ -701,7 +701,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.TransferChronoData(m_MELMEZASoundFileAccess.m_dataCharSet)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CALCULATE_CHECKSUM_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg _
@@ -719,7 +719,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.CalculateChecksumData(m_MELMEZASoundFileAccess.m_dataCharSet)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = If(m_EngineSerialPortAccess.m_PS3, STATE_MACHINE.READ_BOILER_EIS_FIELD_STATE, STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE)
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg _
@@ -737,7 +737,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.ReadEISFields(m_EngineSerialPortAccess.m_EIS_PRIMARY_BASE_ADDRESS, m_EngineSerialPortAccess.m_EIS_TPL_BOILER_FW)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.READ_EIS_FIELD_STATE
 
                 Catch ex As Exception
@@ -758,7 +758,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.ReadEISFields(m_EngineSerialPortAccess.m_EIS_PRIMARY_BASE_ADDRESS, m_EngineSerialPortAccess.m_EIS_TPL_ENGINE_DATA)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
 
                 Catch ex As Exception
@@ -776,7 +776,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("Lf", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     ' Only 1 MB engines identify their flash type before the sectors are written.
                     If m_EngineSerialPortAccess.m_engineMemorySize = "1 MB" Then
                         m_PresentState = STATE_MACHINE.GET_1M_FLASH_TYPE_STATE
@@ -869,7 +869,7 @@ Public Class frmSendingSoundToEngine
                 completionTime = completionTime.AddMinutes(ttlLoadTime)
                 lblLoadTime.Text = ttlLoadTime.ToString & " MINUTES   ( " & completionTime.ToShortTimeString & " )"
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
                 retryCountMax = 3
                 m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
 
@@ -888,7 +888,7 @@ Public Class frmSendingSoundToEngine
                     Me.Cursor = Cursors.WaitCursor
                     m_EngineSerialPortAccess.EraseAndVerifySector(sector)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE
 
                 Catch ex As Exception
@@ -951,7 +951,7 @@ Public Class frmSendingSoundToEngine
                         pbSendData.Minimum = writeAddress
                         pbSendData.Maximum = endWriteAddress
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.WRITE_SECTOR_DATA_STATE
                     ElseIf result = "Skipped" Then
                         ' For a skipped sector, no blocks are sent and it is not verified. The
@@ -969,7 +969,7 @@ Public Class frmSendingSoundToEngine
                         ' Complete.
                         lblProgress.Text = Convert.ToString((CInt((writeAddress - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum) * 100))) & "% Complete"
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
                     End If
 
@@ -1016,7 +1016,7 @@ Public Class frmSendingSoundToEngine
                 ' CHECK_WRITE_SECTOR_RESPONSE_STATE instead of pushing more blocks past it.
                 If writeAddress >= endWriteAddress Or m_EngineSerialPortAccess.m_comPort.BytesToRead > 50 Then
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_WRITE_SECTOR_RESPONSE_STATE
                 End If
 
@@ -1025,7 +1025,7 @@ Public Class frmSendingSoundToEngine
                     Me.Cursor = Cursors.WaitCursor
                     m_EngineSerialPortAccess.CheckWriteSectorResponse()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
                     lblStatus.Text = "Verifing Sector " & sector.ToString & " of " _
                                      & sectorNumber.ToString & " from Engine using TIU on " _
@@ -1049,7 +1049,7 @@ Public Class frmSendingSoundToEngine
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             If retryCountMax > 1 Then
                                 tmrStateMachine.Interval = 150
                                 lblRetryRate.Text = "Retrying sector " & sector.ToString & " of " & sectorNumber.ToString & " at slower rate."
@@ -1075,7 +1075,7 @@ Public Class frmSendingSoundToEngine
                     Me.Cursor = Cursors.WaitCursor
                     m_EngineSerialPortAccess.VerifyWriteSector(sector, m_MELMEZASoundFileAccess.m_dataCharSet)
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
 
                 Catch ex As Exception
@@ -1091,7 +1091,7 @@ Public Class frmSendingSoundToEngine
                             ErrorBox(m_errorMsg, True)
                         Else
                             m_errorMsg = ""
-                            m_stateRetryCount = 3
+                            m_stateRetryCount = RETRY_COUNT
                             m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
                         End If
                     End If
@@ -1139,11 +1139,11 @@ Public Class frmSendingSoundToEngine
                     If eiIndex > 255 Then
                         eiIndex = 0
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.SET_NORMAL_PROGRAMMING_MODE_STATE
                     Else
                         m_errorMsg = ""
-                        m_stateRetryCount = 3
+                        m_stateRetryCount = RETRY_COUNT
                     End If
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg _
@@ -1164,7 +1164,7 @@ Public Class frmSendingSoundToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("Lc", " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
 
                     ' This test uses the engine's type flags, while the HO EE step above used the
                     ' sound file's flags.
@@ -1200,7 +1200,7 @@ Public Class frmSendingSoundToEngine
                         m_EngineSerialPortAccess.EraseAndVerifySector(3)
                     End If
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_WORKING_ADDRESS_2_STATE
 
                 Catch ex As Exception
@@ -1222,7 +1222,7 @@ Public Class frmSendingSoundToEngine
                     m_EngineSerialPortAccess.SendAndResponseLine("y" & m_engineAddress, " okay")
 
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_SCS_MODE_2_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg _
@@ -1239,7 +1239,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.SetSCSMode()
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SEND_STARTUP_STATE
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg _
@@ -1256,7 +1256,7 @@ Public Class frmSendingSoundToEngine
                 Try
                     m_EngineSerialPortAccess.SendAndResponseLine("u4", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SEND_FEATURE_RESET_STATE
 
                 Catch ex As Exception
@@ -1279,7 +1279,7 @@ Public Class frmSendingSoundToEngine
 
                     m_EngineSerialPortAccess.m_comPort.ReadTimeout = 500
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
                     lblProgress.Text = "100% Complete"
 
@@ -1299,7 +1299,7 @@ Public Class frmSendingSoundToEngine
                     ' X1 here pairs with the X0 sent in SCAN_DISABLE_STATE.
                     m_EngineSerialPortAccess.SendAndResponseLine("X1", " okay")
                     m_errorMsg = ""
-                    m_stateRetryCount = 3
+                    m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.COMPLETE_STATE
 
                 Catch ex As Exception
@@ -1376,7 +1376,7 @@ Public Class frmSendingSoundToEngine
                 m_PresentState = STATE_MACHINE.CANCEL_STATE
             Else
                 m_errorMsg = ""
-                m_stateRetryCount = 3
+                m_stateRetryCount = RETRY_COUNT
             End If
 
         Else
