@@ -37,7 +37,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 #Region " Private data "
 
-#If BASE_STATE_MACHINE Then ' second copy of the enum; frmsendingsntoenginefromfile.6.vb holds the one the code uses
+#If BASE_STATE_MACHINE Then ' second copy of the enum; frmSendingSNToEngineFromFile.States.vb holds the one the code uses
     'This enum defines the states used in my state machine
     Private Enum STATE_MACHINE
         ''' <summary>
