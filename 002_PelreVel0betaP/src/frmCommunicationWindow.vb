@@ -237,7 +237,7 @@ Public Class frmCommunicationWindow
 
     End Sub
 
-    Private Sub btnK000000_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnK004000.Click
+    Private Sub btnK004000_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnK004000.Click
         If SerialPortAccess.IsOpen Then
             Try
                 ' Pending input is read and dropped before the command, so it never reaches the
@@ -250,7 +250,7 @@ Public Class frmCommunicationWindow
             End Try
         End If
     End Sub
-    Private Sub btnR000000000100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnR004000000100.Click
+    Private Sub btnR004000000100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnR004000000100.Click
         If SerialPortAccess.IsOpen Then
             Try
                 Dim buf As String = SerialPortAccess.ReadExisting
@@ -377,7 +377,7 @@ Public Class frmCommunicationWindow
             End Try
         End If
     End Sub
-    Private Sub btnW000000000010_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnW004000000010.Click
+    Private Sub btnW004000000010_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnW004000000010.Click
         If SerialPortAccess.IsOpen Then
             Try
                 Dim buf As String = SerialPortAccess.ReadExisting

@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class frmSendingDSPToEngine
     ''' <summary>
-    ''' Number of bytes written to the port per tick while a sector is streamed; currectAddress
+    ''' Number of bytes written to the port per tick while a sector is streamed; currentAddress
     ''' advances by this much each time.
     ''' </summary>
     Private Const BLOCK_SIZE As Integer = 512
@@ -170,7 +170,7 @@ Public Class frmSendingDSPToEngine
         ' Static locals keep their values between ticks and between runs on the same form
         ' instance. Only the states below reset them, so a quick-load rerun starts with what the
         ' previous run left behind.
-        Static currectAddress As Integer = 0
+        Static currentAddress As Integer = 0
         Static startingProgramAddress As Integer = 0
         ' -1 means no port has been tried yet. It is never set back to -1, so a later search
         ' resumes one port below the last one tried.
@@ -179,7 +179,7 @@ Public Class frmSendingDSPToEngine
         ' next sector, and is decremented only after m_stateRetryCount runs out in the response or
         ' verify state.
         Static Retry As Integer = 3
-        Static currectSectorIndex As Integer = 0
+        Static currentSectorIndex As Integer = 0
         Static endSectorIndex As Integer = 0
         ' Counts ticks spent in SEARCH_FOR_TIU_STATE. It sets the number of progress dots and when
         ' the not-found warning appears.
@@ -370,7 +370,7 @@ Public Class frmSendingDSPToEngine
                 '-------------------------------------------------------------------------------
 
                 'Routine to get the Address of the Engine
-                currectAddress = 0
+                currentAddress = 0
                 startingProgramAddress = 0
 
                 m_engineAddress = Nothing
@@ -1201,19 +1201,19 @@ Public Class frmSendingDSPToEngine
                 stopAddress = Val("&H" & m_EISAddress & "&") + Val("&H" & m_EISMaxLength & "&")
 
                 'Find the last sector to erase with the data that is going to be written to it
-                currectSectorIndex = m_EngineSerialPortAccess.ConvertAddressToSector(stopAddress)
+                currentSectorIndex = m_EngineSerialPortAccess.ConvertAddressToSector(stopAddress)
 
                 'Work down from the top, the last sector is blank with 0xff, so no need to erase or verify it.
-                endSectorIndex = currectSectorIndex - 1
+                endSectorIndex = currentSectorIndex - 1
 
                 'Figure out the first sector to update, go grab the first bite in the file up the first sector address
-                currectSectorIndex = m_EngineSerialPortAccess.ConvertAddressToSector(Val("&H" & m_EISAddress & "&"))   'Returns starting sector of file
+                currentSectorIndex = m_EngineSerialPortAccess.ConvertAddressToSector(Val("&H" & m_EISAddress & "&"))   'Returns starting sector of file
 
                 'Set max on progress bar so it only displays the file length of data and set the minimum so the 
                 ' progress bar only starts at the file's starting address 
                 pbSendDataTotal.Maximum = (2 * CInt(m_EngineSerialPortAccess.ConvertSectorToAddress(endSectorIndex + 1)) + 1)
                 ' Both bar limits are doubled so they are in the same byte units as
-                ' currectAddress. An EIS address of 10000 hex gives a minimum of 20000 hex, and if
+                ' currentAddress. An EIS address of 10000 hex gives a minimum of 20000 hex, and if
                 ' 18000 hex starts a sector the maximum is 30001 hex.
                 pbSendDataTotal.Minimum = Val("&H" & m_EISAddress & "&") * 2
 
@@ -1229,7 +1229,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.ERASE_SECTOR_STATE
                 'Display State Text
-                lblStatus.Text = "Erasing Sector " & currectSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Erasing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1240,7 +1240,7 @@ Public Class frmSendingDSPToEngine
                     Me.Cursor = Cursors.WaitCursor
                     ' The sector is erased and checked before every write, including each retry,
                     ' so a rewrite never lands on partly written flash.
-                    m_EngineSerialPortAccess.EraseAndVerifySector(currectSectorIndex)
+                    m_EngineSerialPortAccess.EraseAndVerifySector(currentSectorIndex)
                     m_errorMsg = ""
                     m_stateRetryCount = RETRY_COUNT
 
@@ -1259,7 +1259,7 @@ Public Class frmSendingDSPToEngine
             Case STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE
 
                 'Display State Text
-                lblStatus.Text = "Writing Sector " & currectSectorIndex.ToString & " of " & endSectorIndex.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & Hex(currectAddress / 2).Trim.PadLeft(6, "0"c) & ")"
+                lblStatus.Text = "Writing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & Hex(currentAddress / 2).Trim.PadLeft(6, "0"c) & ")"
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1274,17 +1274,17 @@ Public Class frmSendingDSPToEngine
                     'Tell the TIU to prepair to receive a sector of data to write to the specified sector
                     'If the function returns bytes to saip, then do so
                     '-------------------------------------------------------------------------------------------------
-                    Select Case m_EngineSerialPortAccess.SendWriteSectorCommandWithOffset(currectSectorIndex, m_MTHDSPCodeFileAccess.m_byteCharArray, currectAddress, startingProgramAddress, startingAddress)
+                    Select Case m_EngineSerialPortAccess.SendWriteSectorCommandWithOffset(currentSectorIndex, m_MTHDSPCodeFileAccess.m_byteCharArray, currentAddress, startingProgramAddress, startingAddress)
                         ' Any reply other than "Success" or "Skipped" leaves the state unchanged,
                         ' so the write command is sent again on the next tick. startingAddress is
                         ' the doubled EIS address plus the doubled file start: 10000 hex and 40
                         ' hex give 20080 hex.
                         Case "Success"
-                            ' After the call, startingProgramAddress plus currectAddress is the
+                            ' After the call, startingProgramAddress plus currentAddress is the
                             ' end address that WRITE_SECTOR_DATA_STATE writes up to, and
                             ' pbSendData spans from the present address to that end.
-                            startingProgramAddress = startingProgramAddress + currectAddress
-                            pbSendData.Minimum = currectAddress
+                            startingProgramAddress = startingProgramAddress + currentAddress
+                            pbSendData.Minimum = currentAddress
                             pbSendData.Maximum = startingProgramAddress
                             m_errorMsg = ""
                             m_stateRetryCount = RETRY_COUNT
@@ -1295,22 +1295,22 @@ Public Class frmSendingDSPToEngine
                         Case "Skipped"
                             tmrStateMachine.Interval = 1
 
-                            startingProgramAddress = startingProgramAddress + currectAddress
-                            pbSendData.Minimum = currectAddress
+                            startingProgramAddress = startingProgramAddress + currentAddress
+                            pbSendData.Minimum = currentAddress
                             pbSendData.Maximum = startingProgramAddress
 
-                            ' Moving currectAddress to the end keeps the next sector's command and
+                            ' Moving currentAddress to the end keeps the next sector's command and
                             ' both progress bars in step, as if the sector had been written.
-                            currectAddress = startingProgramAddress
+                            currentAddress = startingProgramAddress
 
 
                             'Display the How Much done----------------------------------------------------
-                            pbSendDataTotal.Value = currectAddress
-                            pbSendData.Value = currectAddress
+                            pbSendDataTotal.Value = currentAddress
+                            pbSendData.Value = currentAddress
                             ' Percent is measured from the bar minimum. For example, current 28000
                             ' hex, minimum 20000 hex and maximum 30001 hex give 32768 / 65537,
                             ' shown as 50%.
-                            lblProgress.Text = Convert.ToString(CInt(((currectAddress - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum)) * 100)) & "% Complete"
+                            lblProgress.Text = Convert.ToString(CInt(((currentAddress - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum)) * 100)) & "% Complete"
 
 
                             m_errorMsg = ""
@@ -1329,7 +1329,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.WRITE_SECTOR_DATA_STATE
                 'Display State Text
-                lblStatus.Text = "Writing Sector " & currectSectorIndex.ToString & " of " & endSectorIndex.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & Hex(currectAddress / 2).Trim.PadLeft(6, "0"c) & ")"
+                lblStatus.Text = "Writing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & Hex(currentAddress / 2).Trim.PadLeft(6, "0"c) & ")"
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1342,7 +1342,7 @@ Public Class frmSendingDSPToEngine
                 '-------------------------------------------------------------------------------------------------------------------------
 
                 'Subtract off the start address offset so the program ploint in the file array as the right place
-                fileStartingAddress = (currectAddress - (Val("&H" & m_EISAddress & "&") * 2)) + (m_MTHDSPCodeFileAccess.m_startAddress * 2)
+                fileStartingAddress = (currentAddress - (Val("&H" & m_EISAddress & "&") * 2)) + (m_MTHDSPCodeFileAccess.m_startAddress * 2)
 
                 'Send the data out to the Engine
                 Try
@@ -1351,7 +1351,7 @@ Public Class frmSendingDSPToEngine
                     ' the whole rewrite of that sector.
                     If Retry = 3 Then
                         Dim pauseTime As Double
-                        pauseTime = m_EngineSerialPortAccess.GetBlockInterval(m_MTHDSPCodeFileAccess.m_byteCharArray, currectAddress, BLOCK_SIZE, startingAddress)
+                        pauseTime = m_EngineSerialPortAccess.GetBlockInterval(m_MTHDSPCodeFileAccess.m_byteCharArray, currentAddress, BLOCK_SIZE, startingAddress)
                         ' A block interval above 0.5 slows the ticks to 150 ms and colours the bar
                         ' yellow; otherwise ticks run at 1 ms with a blue bar.
                         If pauseTime > 0.5 Then
@@ -1369,7 +1369,7 @@ Public Class frmSendingDSPToEngine
                     ' fileStartingAddress maps the device byte address to an index in
                     ' m_byteCharArray by removing the doubled EIS address and adding the doubled
                     ' file start. For example, with an EIS address of 10000 hex, a file start of
-                    ' 40 hex and currectAddress 20000 hex, the read starts at index 80 hex. Each
+                    ' 40 hex and currentAddress 20000 hex, the read starts at index 80 hex. Each
                     ' tick writes exactly BLOCK_SIZE bytes from there.
                     m_EngineSerialPortAccess.m_comPort.Write(m_MTHDSPCodeFileAccess.m_byteCharArray, fileStartingAddress, BLOCK_SIZE)
                 Catch ex As Exception
@@ -1378,18 +1378,18 @@ Public Class frmSendingDSPToEngine
 
 
                 'Figure out how much done
-                currectAddress = currectAddress + BLOCK_SIZE
+                currentAddress = currentAddress + BLOCK_SIZE
 
                 'Display the How Much done----------------------------------------------------
-                pbSendDataTotal.Value = currectAddress
-                pbSendData.Value = currectAddress
-                lblProgress.Text = Convert.ToString(CInt(((currectAddress - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum)) * 100)) & "% Complete"
+                pbSendDataTotal.Value = currentAddress
+                pbSendData.Value = currentAddress
+                lblProgress.Text = Convert.ToString(CInt(((currentAddress - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum)) * 100)) & "% Complete"
 
                 ' Streaming stops when the sector's end is reached or when more than 50 bytes are
                 ' already waiting in the input buffer; a reply arriving before the sector is fully
                 ' sent is then read by CHECK_WRITE_SECTOR_RESPONSE_STATE instead of being buried
                 ' under more data.
-                If currectAddress >= startingProgramAddress Or m_EngineSerialPortAccess.m_comPort.BytesToRead > 50 Then
+                If currentAddress >= startingProgramAddress Or m_EngineSerialPortAccess.m_comPort.BytesToRead > 50 Then
                     m_errorMsg = ""
                     m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_WRITE_SECTOR_RESPONSE_STATE
@@ -1414,7 +1414,7 @@ Public Class frmSendingDSPToEngine
 
                     ' The verify text is shown early because the next tick starts with the verify
                     ' call.
-                    lblStatus.Text = "Verifing Sector " & currectSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                    lblStatus.Text = "Verifing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
                     Me.Update()
                 Catch exp As Exception
                     Me.UseWaitCursor = False
@@ -1445,11 +1445,11 @@ Public Class frmSendingDSPToEngine
                             If Retry > 1 Then
                                 'Show the error message and pause for halfa second before trying again
                                 tmrStateMachine.Interval = 150
-                                lblRetryRate.Text = "Retrying sector " & currectSectorIndex.ToString & " of " & endSectorIndex.ToString & " at slower rate."
+                                lblRetryRate.Text = "Retrying sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " at slower rate."
                             Else
                                 'Show the error message and pause for halfa second before trying again
                                 tmrStateMachine.Interval = 550
-                                lblRetryRate.Text = "Retrying sector " & currectSectorIndex.ToString & " of " & endSectorIndex.ToString & " at slowest rate."
+                                lblRetryRate.Text = "Retrying sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " at slowest rate."
                             End If
                             clbStatus.Items.Insert(0, lblRetryRate.Text)
 
@@ -1470,7 +1470,7 @@ Public Class frmSendingDSPToEngine
                 tmrStateMachine.Interval = 1
                 lblRetryRate.Text = ""
 
-                lblStatus.Text = "Verifing Sector " & currectSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Verifing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1481,7 +1481,7 @@ Public Class frmSendingDSPToEngine
                     Me.Cursor = Cursors.WaitCursor
                     ' Verify compares against the same startingAddress used for writing, so both
                     ' must come from the same EIS address and file start.
-                    m_EngineSerialPortAccess.VerifyWriteSectorWithOffset(currectSectorIndex, m_MTHDSPCodeFileAccess.m_byteCharArray, startingAddress)
+                    m_EngineSerialPortAccess.VerifyWriteSectorWithOffset(currentSectorIndex, m_MTHDSPCodeFileAccess.m_byteCharArray, startingAddress)
                     m_errorMsg = ""
                     m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.COMPLETE_ERASE_AND_WRITE_SECTOR_STATE
@@ -1510,8 +1510,8 @@ Public Class frmSendingDSPToEngine
 
                 ' The sector index only moves forward here, after a verify or a skipped sector;
                 ' retries go back to ERASE_SECTOR_STATE with the same index.
-                currectSectorIndex = currectSectorIndex + 1
-                If currectSectorIndex > endSectorIndex Then
+                currentSectorIndex = currentSectorIndex + 1
+                If currentSectorIndex > endSectorIndex Then
 
                     'Finished with the file so reset mode to normal
                     m_PresentState = STATE_MACHINE.SET_NORMAL_PROGRAMMING_MODE_STATE
@@ -2014,12 +2014,12 @@ Public Class frmSendingDSPToEngine
                     ' fileInUpdate is set arrayFileNames(0) must sit in a folder made only for
                     ' this load. After Me.Close this case exits before the timer is re-enabled, so
                     ' the state machine stops here.
-                    Dim folderBrowser As String
+                    Dim extractFolder As String
                     'trim off the file name
-                    folderBrowser = m_FileUtils.TrimFileName(arrayFileNames(0))
-                    If IO.Directory.Exists(folderBrowser) Then
+                    extractFolder = m_FileUtils.TrimFileName(arrayFileNames(0))
+                    If IO.Directory.Exists(extractFolder) Then
                         'delete the directory
-                        IO.Directory.Delete(folderBrowser, True)
+                        IO.Directory.Delete(extractFolder, True)
                     End If
                 End If
 

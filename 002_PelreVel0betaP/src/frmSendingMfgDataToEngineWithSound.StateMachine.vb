@@ -54,7 +54,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
         Dim numServed As Integer       'This object is used to hold the number of engines served
         Dim timeCountNew As Date       'This object is used to calculate the total time
         Dim totalMinutes As Double     'This object is used to calculate the total time
-        Dim TimeSpan As TimeSpan       'This object is used to calculate the total time
+        Dim elapsed As TimeSpan        'This object is used to calculate the total time
         Dim dataTransferMinute As Double 'This object is used to hold the number of minutes to Transfer 1 K characters
         Dim estimateLoadTime As Integer 'This object is used to calculate the total time
 
@@ -1949,10 +1949,10 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 Media.SystemSounds.Exclamation.Play()               'Tell the user the load has completed
                 timeCountNew = TimeOfDay  'Save ending time to allow total time calculation
-                TimeSpan = timeCountNew.Subtract(timeCountOld)         'Get the change in time
+                elapsed = timeCountNew.Subtract(timeCountOld)         'Get the change in time
                 ' Only whole hours and minutes are counted and seconds are dropped, so 1 h 23 min
                 ' 40 s gives 83.
-                totalMinutes = TimeSpan.Hours * 60 + TimeSpan.Minutes
+                totalMinutes = elapsed.Hours * 60 + elapsed.Minutes
 
 
                 If okToCalcTime Then  'see if we should calculate the time it takes to send each 1 kb of data
