@@ -152,14 +152,14 @@ Public Class class_TIUSerialPort
                         'If the chip is in a neutral status, then both ID1:0 and ID:0 = 11'
                         If ((dataByte(1) And &HC) <> &HC) Then
                             Throw New ApplicationException("Application Error #4 - CheckStatusRegister()" & vbCrLf & _
-                                "SRD1: 0x" & Hex(dataByte(1)).ToString)
+                                "SRD1: 0x" & Hex(dataByte(1)))
                         End If
 
                     Case "Erased"
                         'Verify that bit 0x20 is clear on SRD.  Throw error if not..
                         If ((dataByte(0) Or &HDF) <> &HDF) Then
                             Throw New ApplicationException("Application Error #3 - CheckStatusRegister()" & vbCrLf & _
-                                "SRD: 0x" & Hex(dataByte(0)).ToString)
+                                "SRD: 0x" & Hex(dataByte(0)))
                         End If
 
                     Case "Ready"
@@ -170,8 +170,8 @@ Public Class class_TIUSerialPort
                 End Select
             Else
                 Throw New ApplicationException("Application Error #2 - CheckStatusRegister()" & vbCrLf & _
-                    "Invalid status bits on SRD: 0x" & Hex(dataByte(0)).ToString & _
-                    "SRD1: 0x" & Hex(dataByte(1)).ToString)
+                    "Invalid status bits on SRD: 0x" & Hex(dataByte(0)) & _
+                    "SRD1: 0x" & Hex(dataByte(1)))
             End If
 
         Catch ex As SystemException

@@ -143,7 +143,7 @@ Public Class frmAutoSearchForTIU
                 Dim stateResponse As String
 
                 'Show the "Searching For TIU" message with one more dot in line with each scan of port.
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString _
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName _
                                   & " ".PadRight(dotCount, ".")
 
                 dotCount += 1
@@ -179,7 +179,7 @@ Public Class frmAutoSearchForTIU
                 End Try
 
             Case STATE_MACHINE.GET_PASSWORD_STATE
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 Me.Update()
                 Try
                     m_EngineSerialPortAccess.UnlockTIUWithPassword()
@@ -190,12 +190,12 @@ Public Class frmAutoSearchForTIU
                 End Try
 
             Case STATE_MACHINE.COMPLETE_STATE ' Last State In State Machine
-                lblStatus.Text = "TIU Found on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "TIU Found on " & m_EngineSerialPortAccess.m_comPort.PortName
                 Me.Update()
                 SystemSounds.Exclamation.Play()
                 MsgBox("Auto Search for TIU is Complete!" & Chr(13) & Chr(10) & lblStatus.Text, MsgBoxStyle.Information)
                 'Store the comport setting.
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
                 ' CANCEL_STATE lets the close skip the confirmation prompt.
                 m_PresentState = STATE_MACHINE.CANCEL_STATE
 

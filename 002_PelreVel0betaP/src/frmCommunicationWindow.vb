@@ -77,7 +77,7 @@ Public Class frmCommunicationWindow
                 SerialPortAccess.BaudRate = 57600
                 ' N, 8, 1 matches the SerialPort defaults for parity, data bits and stop bits,
                 ' which are not set here.
-                lblStatus.Text = "Trying to open the Serial Port " & SerialPortAccess.PortName.ToString & " at " & SerialPortAccess.BaudRate.ToString & ", N, 8, 1"
+                lblStatus.Text = "Trying to open the Serial Port " & SerialPortAccess.PortName & " at " & SerialPortAccess.BaudRate.ToString & ", N, 8, 1"
                 Try
                     ' Open throws if the port is already open, so it is closed first.
                     If SerialPortAccess.IsOpen Then
@@ -93,7 +93,7 @@ Public Class frmCommunicationWindow
 
 
             Case STATE_MACHINE.SEARCH_FOR_RECEIVE
-                lblStatus.Text = "Connected to Serial Port " & SerialPortAccess.PortName.ToString & " at " & SerialPortAccess.BaudRate.ToString & ", N, 8, 1"
+                lblStatus.Text = "Connected to Serial Port " & SerialPortAccess.PortName & " at " & SerialPortAccess.BaudRate.ToString & ", N, 8, 1"
                 ' Forces a repaint, because the receive box is updated from inside the tick.
                 Me.Update()
 

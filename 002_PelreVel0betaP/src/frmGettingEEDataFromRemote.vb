@@ -159,7 +159,7 @@ Public Class frmGettingEEDataFromRemote
                 End Try
 
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
-                lblStatus.Text = "Searching for TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(m_waitingCount, ".")
+                lblStatus.Text = "Searching for TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & " ".PadRight(m_waitingCount, ".")
                 m_waitingCount += 1
                 ' The search counter only grows in this state, so the warning comes after 50
                 ' failed searches. It then repeats every 50 more.
@@ -181,7 +181,7 @@ Public Class frmGettingEEDataFromRemote
                     m_PresentState = STATE_MACHINE.GET_PORTS_STATE
                 End Try
             Case STATE_MACHINE.CHECK_FOR_UPLOAD_STATE
-                lblStatus.Text = "Waiting for upload command from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Waiting for upload command from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -208,7 +208,7 @@ Public Class frmGettingEEDataFromRemote
                 pnlStatus.Visible = False
                 pnlProgramming.Visible = True
                 lblFileName.Text = dlgSaveEEDataFile.FileName
-                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
                 ' The bars are only set up when starting from address 0. CurrentAddress goes back
                 ' to START_ADDRESS after the last block.
                 If (CurrentAddress = 0) Then
@@ -217,7 +217,7 @@ Public Class frmGettingEEDataFromRemote
                     pbSendData.Maximum = END_ADDRESS
                     pbSendDataTotal.Minimum = 0
                     pbSendDataTotal.Maximum = END_ADDRESS
-                    lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & "  (" & Hex$(CurrentAddress).Trim.PadLeft(4, "0") & ")"
+                    lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex$(CurrentAddress).Trim.PadLeft(4, "0") & ")"
                 End If
                 m_bytesTimeout = 250
                 m_errorMsg = ""                 'reset for new state.
@@ -225,7 +225,7 @@ Public Class frmGettingEEDataFromRemote
                 m_PresentState = STATE_MACHINE.READ_DATA_STATE
 
             Case STATE_MACHINE.READ_DATA_STATE
-                lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & "  (" & Hex$(CurrentAddress).Trim.PadLeft(4, "0") & ")"
+                lblStatus.Text = "Getting the EE Data from the Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & "  (" & Hex$(CurrentAddress).Trim.PadLeft(4, "0") & ")"
                 Me.Update()
 
                 Dim m_receivedPacketLength As Integer = m_TIURemoteEEDataSerialPortAccess.m_comPort.BytesToRead
@@ -299,7 +299,7 @@ Public Class frmGettingEEDataFromRemote
                 End Try
 
             Case STATE_MACHINE.COMPLETE_STATE
-                lblStatus.Text = "Completed Getting EE Data from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Completed Getting EE Data from Remote using TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 System.Media.SystemSounds.Exclamation.Play()

@@ -212,7 +212,7 @@ Public Class frmGettingSoundFromEngine
                 ' The dot trail grows with the attempt count. With retryCount 4 the suffix is "
                 ' ..." (a space and three dots).
                 lblStatus.Text = "Searching for TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(retryCount, ".")
+                     m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(retryCount, ".")
                 retryCount = retryCount + 1
                 ' After 50 failed attempts the user gets a warning, and the count starts again, so
                 ' the search never gives up on its own.
@@ -241,7 +241,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.GET_PASSWORD_STATE
                 lblStatus.Text = "Unlocking the TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Send our password
@@ -256,12 +256,12 @@ Public Class frmGettingSoundFromEngine
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = True
                 lblTIUFound.Text = "TIU FOUND ON " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 ' Saves the port where the TIU answered, so the next run tries only this port (see
                 ' OPEN_PORT_STATE).
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
                 lblStatus.Text = "Disabling Scan using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Send Scan disable command.
@@ -285,7 +285,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 lblStatus.Text = "Checking for Engine using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -322,7 +322,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SET_WORKING_ADDRESS_STATE
                 lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & _
-                     " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'The Boiler code expects a number like 'y1 which would map to AD 0.
@@ -344,7 +344,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SET_SCS_MODE_STATE
                 lblStatus.Text = "Setting SCS mode of TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Send SCS Mode select.
@@ -363,7 +363,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SET_THROTTLE_STATE
                 lblStatus.Text = "Setting throttle off using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Send throttle command
@@ -382,7 +382,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SET_VOLUME_STATE
                 lblStatus.Text = "Setting volume off using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Send volume command
@@ -401,7 +401,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SET_LIGHTS_STATE
                 lblStatus.Text = "Setting lights off using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Send light command
@@ -421,7 +421,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SET_QUALITY_STATE
                 lblStatus.Text = "Checking quality of connection using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Test the quality being at least 95%
@@ -450,7 +450,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
                 lblStatus.Text = "Determine long address support with TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Determine if a Long address command is supported
@@ -469,7 +469,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
                 lblStatus.Text = "Determine extended address support with TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Test the Extended address support 
@@ -488,7 +488,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.GET_ENGINE_TYPE_STATE
                 lblStatus.Text = "Getting Engine type using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Check the engine for its type [DLS or PS2]
@@ -523,7 +523,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 lblStatus.Text = "Determine Engine memory size with TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Determine if a Engine Memory Size
@@ -585,7 +585,7 @@ Public Class frmGettingSoundFromEngine
             Case STATE_MACHINE.CHECK_READ_HO_EE_PARAM_STATE
 
                 lblStatus.Text = "Checking get of PS3 Engine EE data using TIU on " & _
-                                 m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & _
+                                 m_EngineSerialPortAccess.m_comPort.PortName & "   (" & _
                                  Hex(Read_EE_Param).Trim.PadLeft(2, "0") & ")"
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -618,7 +618,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.READ_BOILER_EIS_FIELD_STATE
                 lblStatus.Text = "Reading the Boiler EIS fields from the Engine using TIU on " & _
-                        m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                        m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -640,7 +640,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.READ_EIS_FIELD_STATE
                 lblStatus.Text = "Reading Flash EIS fields from the Engine using TIU on " & _
-                        m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                        m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -701,14 +701,14 @@ Public Class frmGettingSoundFromEngine
 
                 m_errorMsg = ""
                 timeStartReport = TimeOfDay
-                lblStartTime.Text = "Started at: " & (TimeOfDay.ToShortTimeString).ToString
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
                 m_stateRetryCount = RETRY_COUNT
                 ' Paths under 65 characters are shown whole. Longer paths are shown as "..."
                 ' followed by their last 65 characters.
                 If (dlgSaveSoundFile.FileName.Length < 65) Then
                     lblFileName.Text = dlgSaveSoundFile.FileName
                 Else
-                    lblFileName.Text = "..." & Microsoft.VisualBasic.Right(dlgSaveSoundFile.FileName.ToString, 65)
+                    lblFileName.Text = "..." & Microsoft.VisualBasic.Right(dlgSaveSoundFile.FileName, 65)
                 End If
                 m_PresentState = STATE_MACHINE.READ_DATA_STATE
 
@@ -718,7 +718,7 @@ Public Class frmGettingSoundFromEngine
                 ' interval back, so it stays at 1 for the rest of this form's life.
                 tmrStateMachine.Interval = 1
                 lblStatus.Text = "Getting the Sound File from the Engine using TIU on " & _
-                                 m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & _
+                                 m_EngineSerialPortAccess.m_comPort.PortName & "   (" & _
                                  Hex(sendDataCount1K).Trim.PadLeft(5, "0") & ")"
                 ' The counter is 0 only before the first block, because PREP_FOR_GET_PORTS_STATE
                 ' and the end of the read both reset it, so the progress bars are set up once per
@@ -815,7 +815,7 @@ Public Class frmGettingSoundFromEngine
                 tmrStateMachine.Interval = 1
 
                 lblStatus.Text = "Getting HO Engine EE data using TIU on " & _
-                                 m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & _
+                                 m_EngineSerialPortAccess.m_comPort.PortName & "   (" & _
                                  Hex(Read_EE_Param).Trim.PadLeft(2, "0") & ")"
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -843,7 +843,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SET_WORKING_ADDRESS_2_STATE
                 lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & _
-                     " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Set the working engine address again.
@@ -864,7 +864,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SET_SCS_MODE_2_STATE
                 lblStatus.Text = "Setting SCS mode of TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Sends SCS mode select.
@@ -883,7 +883,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SEND_STARTUP_STATE
                 lblStatus.Text = "Sending shutdown using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Send shutdown command
@@ -902,7 +902,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SEND_FEATURE_RESET_STATE
                 lblStatus.Text = "Sending Feature Reset using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Send Feature Reset command with a longer read timeout.
@@ -926,7 +926,7 @@ Public Class frmGettingSoundFromEngine
 
             Case STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
                 lblStatus.Text = "Setting TIU scan enable using TIU on " & _
-                     m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                     m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 'Send Scan enable command.
@@ -967,7 +967,7 @@ Public Class frmGettingSoundFromEngine
                         My.Settings.Average1KBGetTimeInSec = (My.Settings.Average1KBGetTimeInSec + minutesPer1K) / 2
                     End If
                     MsgBox("Getting the Sound File from the Engine Complete!" & vbCrLf & vbCrLf & "Completed at: " & _
-                           (TimeOfDay.ToShortTimeString).ToString & vbCrLf & "Total time was " & elapseMinutes.ToString & " minutes.", MsgBoxStyle.Information)
+                           TimeOfDay.ToShortTimeString & vbCrLf & "Total time was " & elapseMinutes.ToString & " minutes.", MsgBoxStyle.Information)
                     m_errorMsg = ""
                     m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CANCEL_STATE

@@ -455,7 +455,7 @@ Public Class frmSendingDSPToEngine
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 'This request the TIU to send back a Y1 is one is connected
                 'Display State Text
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(waitedtoLong, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(waitedtoLong, "."c)
                 'Increment the time it has been waiting in the sgtate
                 waitedtoLong = waitedtoLong + 1
                 'Check to see if we are hanging here to long
@@ -490,7 +490,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.GET_PASSWORD_STATE
                 'Display State Text
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -513,12 +513,12 @@ Public Class frmSendingDSPToEngine
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = True
 
-                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName
                 ' The port is saved as soon as a TIU answers, before the scan-disable command
                 ' succeeds.
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
 
-                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -549,7 +549,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 'Display State Text
-                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -604,7 +604,7 @@ Public Class frmSendingDSPToEngine
             Case STATE_MACHINE.SET_WORKING_ADDRESS_STATE
                 'Set working address to Engine
                 'Display State Text
-                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -629,7 +629,7 @@ Public Class frmSendingDSPToEngine
                 'Read the DSP Code Version in the Engine
             Case STATE_MACHINE.READ_DSP_CODE_DATA_STATE
                 'Display State Text
-                lblStatus.Text = "Getting Flash Code Version from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting Flash Code Version from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -701,7 +701,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SET_SCS_MODE_STATE
                 'Display State Text
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -730,7 +730,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SET_THROTTLE_STATE
                 'Display State Text
-                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -755,7 +755,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SET_VOLUME_STATE
                 'Display State Text
-                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -780,7 +780,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SET_LIGHTS_STATE
                 'Display State Text
-                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -806,7 +806,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SET_QUALITY_STATE
                 'Display State Text
-                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -847,7 +847,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
                 'Display State Text
-                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -876,7 +876,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
                 'Display State Text
-                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -903,7 +903,7 @@ Public Class frmSendingDSPToEngine
             Case STATE_MACHINE.GET_ENGINE_TYPE_STATE
                 'Find the Engine type for older loaders
                 'Display State Text
-                lblStatus.Text = "Getting Engine type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting Engine type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1011,7 +1011,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 'Display State Text
-                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
 
                 'Diplay the information on the windows
@@ -1064,7 +1064,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.READ_EIS_FIELD_STATE
                 'Display State Text
-                lblStatus.Text = "Reading the EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Reading the EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1151,7 +1151,7 @@ Public Class frmSendingDSPToEngine
             ' after each file to switch back.
             Case STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
                 'Display State Text
-                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1179,7 +1179,7 @@ Public Class frmSendingDSPToEngine
                 tmrStateMachine.Interval = 1
 
                 'Display State Text
-                lblStatus.Text = "Sending the " & m_CodeType & " Code to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending the " & m_CodeType & " Code to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 If arrayFileNames(firmwareCounter).Length < 65 Then
@@ -1218,7 +1218,7 @@ Public Class frmSendingDSPToEngine
                 pbSendDataTotal.Minimum = Val("&H" & m_EISAddress & "&") * 2
 
                 progressBarStartTime = TimeOfDay
-                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
                 m_errorMsg = ""
                 m_stateRetryCount = RETRY_COUNT
 
@@ -1229,7 +1229,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.ERASE_SECTOR_STATE
                 'Display State Text
-                lblStatus.Text = "Erasing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Erasing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1259,7 +1259,7 @@ Public Class frmSendingDSPToEngine
             Case STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE
 
                 'Display State Text
-                lblStatus.Text = "Writing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & Hex(currentAddress / 2).Trim.PadLeft(6, "0"c) & ")"
+                lblStatus.Text = "Writing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "    (" & Hex(currentAddress / 2).Trim.PadLeft(6, "0"c) & ")"
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1329,7 +1329,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.WRITE_SECTOR_DATA_STATE
                 'Display State Text
-                lblStatus.Text = "Writing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & Hex(currentAddress / 2).Trim.PadLeft(6, "0"c) & ")"
+                lblStatus.Text = "Writing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "    (" & Hex(currentAddress / 2).Trim.PadLeft(6, "0"c) & ")"
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1414,7 +1414,7 @@ Public Class frmSendingDSPToEngine
 
                     ' The verify text is shown early because the next tick starts with the verify
                     ' call.
-                    lblStatus.Text = "Verifing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                    lblStatus.Text = "Verifing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                     Me.Update()
                 Catch exp As Exception
                     Me.UseWaitCursor = False
@@ -1470,7 +1470,7 @@ Public Class frmSendingDSPToEngine
                 tmrStateMachine.Interval = 1
                 lblRetryRate.Text = ""
 
-                lblStatus.Text = "Verifing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Verifing Sector " & currentSectorIndex.ToString & " of " & endSectorIndex.ToString & " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1529,7 +1529,7 @@ Public Class frmSendingDSPToEngine
             Case STATE_MACHINE.SET_NORMAL_PROGRAMMING_MODE_STATE
                 'Display State Text
                 tmrStateMachine.Interval = 250
-                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1556,7 +1556,7 @@ Public Class frmSendingDSPToEngine
             Case STATE_MACHINE.SET_WORKING_ADDRESS_AGAIN_STATE
                 'Set working address to Engine
                 'Display State Text
-                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1583,7 +1583,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SET_SCS_MODE_AGAIN_STATE
                 'Display State Text
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1666,7 +1666,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SEND_POWER_CYCLE_o0_STATE
                 'Display State Text
-                lblStatus.Text = "Sending Power Cycle Off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Power Cycle Off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1739,7 +1739,7 @@ Public Class frmSendingDSPToEngine
                 End Try
             Case STATE_MACHINE.SEND_POWER_CYCLE_o1_STATE
                 'Display State Text
-                lblStatus.Text = "Sending Power Cycle On using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Power Cycle On using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1809,7 +1809,7 @@ Public Class frmSendingDSPToEngine
                 'Set working address to Engine
                 'Display State Text
 
-                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -1835,7 +1835,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SET_SCS_MODE_3RD_TIME_STATE
                 'Display State Text
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1862,7 +1862,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SEND_STARTUP_STATE
                 'Display State Text
-                lblStatus.Text = "Sending startup using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending startup using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1891,7 +1891,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.SEND_FEATURE_RESET_STATE
                 'Display State Text
-                lblStatus.Text = "Sending Feature Reset using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Feature Reset using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1927,7 +1927,7 @@ Public Class frmSendingDSPToEngine
             ' X1 turns the TIU scan back on, undoing the X0 sent in SCAN_DISABLE_STATE.
             Case STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
                 'Display State Text
-                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1955,7 +1955,7 @@ Public Class frmSendingDSPToEngine
 
             Case STATE_MACHINE.COMPLETE_STATE
                 'Display State Text
-                lblStatus.Text = "Completed Sending " & m_CodeType & " Code to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Completed Sending " & m_CodeType & " Code to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 'Diplay the information on the windows
                 clbStatus.Items.Insert(0, lblStatus.Text)

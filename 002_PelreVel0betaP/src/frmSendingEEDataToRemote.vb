@@ -122,7 +122,7 @@ Public Class frmSendingEEDataToRemote  'Sending EEData to Remote
                 If dlgOpenEEDataFile.FileName.Length < 47 Then
                     lblFileLoaded.Text = dlgOpenEEDataFile.FileName
                 Else
-                    lblFileLoaded.Text = "..." & Strings.Right(dlgOpenEEDataFile.FileName.ToString, 47)
+                    lblFileLoaded.Text = "..." & Strings.Right(dlgOpenEEDataFile.FileName, 47)
                 End If
 
             Case STATE_MACHINE.GET_PORTS_STATE             '3
@@ -187,7 +187,7 @@ Public Class frmSendingEEDataToRemote  'Sending EEData to Remote
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE          '5
                 ' One more dot per attempt. With dotCount 4 the suffix is " ..." (one space and
                 ' three dots).
-                lblStatus.Text = "Searching for TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & _
+                lblStatus.Text = "Searching for TIU on " & m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & _
                      " ".PadRight(dotCount, "."c)
                 dotCount += 1
                 ' After 51 failed searches the user is warned and the count starts over. Searching
@@ -212,7 +212,7 @@ Public Class frmSendingEEDataToRemote  'Sending EEData to Remote
                 End Try
             Case STATE_MACHINE.CHECK_FOR_DOWNLOAD_STATE         '6
                 lblStatus.Text = "Waiting for download command from Remote using TIU on " & _
-                                 m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString
+                                 m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -241,10 +241,10 @@ Public Class frmSendingEEDataToRemote  'Sending EEData to Remote
                 If dlgOpenEEDataFile.FileName.Length < 65 Then
                     lblFileName.Text = dlgOpenEEDataFile.FileName
                 Else
-                    lblFileName.Text = "..." & Strings.Right(dlgOpenEEDataFile.FileName.ToString, 65)
+                    lblFileName.Text = "..." & Strings.Right(dlgOpenEEDataFile.FileName, 65)
                 End If
 
-                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
                 ' Progress bar ranges are set only at the start of a transfer. blocksSent is reset
                 ' to 0 when a transfer completes.
                 If blocksSent = 0 Then
@@ -254,7 +254,7 @@ Public Class frmSendingEEDataToRemote  'Sending EEData to Remote
                     pbSendDataTotal.Minimum = 0
                     pbSendDataTotal.Maximum = m_EERemoteFileAccess.m_dataRecords.Length
                     lblStatus.Text = "Sending the EE Data to the Remote using TIU on " & _
-                                     m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & _
+                                     m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & _
                                      "  (" & blocksSent.ToString.Trim.PadLeft(4, "0"c) & ")"
                 End If
 
@@ -267,8 +267,8 @@ Public Class frmSendingEEDataToRemote  'Sending EEData to Remote
                 ' The counter is shown in hex as blocksSent * 16. For example, block 5 shows
                 ' "0050".
                 lblStatus.Text = "Sending the EE Data to the Remote using TIU on " & _
-                                 m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString & _
-                                 "  (" & Hex(blocksSent * 16).ToString.Trim.PadLeft(4, "0"c) & ")"
+                                 m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName & _
+                                 "  (" & Hex(blocksSent * 16).Trim.PadLeft(4, "0"c) & ")"
                 Me.Update()
                 Try
                     '=================================================================   
@@ -315,7 +315,7 @@ Public Class frmSendingEEDataToRemote  'Sending EEData to Remote
 
             Case STATE_MACHINE.COMPLETE_STATE                       '10
                 lblStatus.Text = "Completed Sending EE Data to the Remote using TIU on " & _
-                                 m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName.ToString
+                                 m_TIURemoteEEDataSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 System.Media.SystemSounds.Exclamation.Play()

@@ -119,7 +119,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 ' The dot trail grows by one per attempt. PadRight pads the single space to z
                 ' characters, so z = 4 gives " ...". After 50 attempts the user is warned and the
                 ' count starts again.
-                lblStatus.Text = "Searching for TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString + " ".PadRight(z, "."c)
+                lblStatus.Text = "Searching for TIU on " + m_EngineSerialPortAccess.m_comPort.PortName + " ".PadRight(z, "."c)
                 z = z + 1
                 If z > 50 Then
                     MsgBox("WARNING: The program is having a hard time finding a TIU connected." + vbCrLf + "Confirm that all the connections are correct and cycle power on the TIU.", MsgBoxStyle.Exclamation)
@@ -144,7 +144,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_PresentState = STATE_MACHINE.GET_PORTS_STATE 'try the next port
                 End Try
             Case STATE_MACHINE.GET_PASSWORD_STATE
-                lblStatus.Text = "Unlocking the TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Unlocking the TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -161,11 +161,11 @@ Partial Public Class frmSendingMfgDataToEngine
 
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = True
-                lblTIUFound.Text = "TIU FOUND ON " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblTIUFound.Text = "TIU FOUND ON " + m_EngineSerialPortAccess.m_comPort.PortName
                 ' From here on OPEN_PORT_STATE uses this name rather than scanning, for example
                 ' when SET_QUALITY_STATE sends the run back to PREP_FOR_GET_PORTS_STATE.
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString
-                lblStatus.Text = "Disabling Scan using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
+                lblStatus.Text = "Disabling Scan using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -187,7 +187,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.CHECK_FOR_ENGINES_STATE
-                lblStatus.Text = "Checking for Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking for Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -239,7 +239,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SET_WORKING_ADDRESS_STATE
-                lblStatus.Text = "Setting working engine address " + m_engineAddressDisplay + " using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting working engine address " + m_engineAddressDisplay + " using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -258,7 +258,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SET_SCS_MODE_STATE
-                lblStatus.Text = "Setting SCS mode of TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -276,7 +276,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SET_THROTTLE_STATE
-                lblStatus.Text = "Setting throttle off using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting throttle off using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -294,7 +294,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SET_VOLUME_STATE
-                lblStatus.Text = "Setting volume off using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume off using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -312,7 +312,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SET_LIGHTS_STATE
-                lblStatus.Text = "Setting lights off using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting lights off using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -330,7 +330,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SET_QUALITY_STATE
-                lblStatus.Text = "Checking quality of connection using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking quality of connection using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -362,7 +362,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
-                lblStatus.Text = "Determine long address support with TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine long address support with TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -380,7 +380,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
-                lblStatus.Text = "Determine extended address support with TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine extended address support with TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -398,7 +398,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.GET_ENGINE_TYPE_STATE
-                lblStatus.Text = "Getting Engine type using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting Engine type using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -436,7 +436,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_PresentState = STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 End If
             Case STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
-                lblStatus.Text = "Determine Engine memory size with TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine Engine memory size with TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 Me.Update()
                 Try
                     m_EngineSerialPortAccess.EngineMemorySize()
@@ -466,7 +466,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 m_errorMsg = ""
                 m_stateRetryCount = RETRY_COUNT
 
-                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString + "   (" + Hex(Block_base_index).Trim.PadLeft(4, "0"c) + ")"
+                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName + "   (" + Hex(Block_base_index).Trim.PadLeft(4, "0"c) + ")"
                 m_PresentState = STATE_MACHINE.PREP_FOR_DATA_READ_STATE
             Case STATE_MACHINE.PREP_FOR_DATA_READ_STATE
                 ' A 1 ms tick lets the blocks be read back to back. The write retries and
@@ -487,7 +487,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 pbSendData.Maximum = Block_left_to_write + 1
                 pbSendData.Value = 0
 
-                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString + "   (" + Hex(Block_base_index).Trim.PadLeft(4, "0"c) + ")"
+                lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName + "   (" + Hex(Block_base_index).Trim.PadLeft(4, "0"c) + ")"
                 m_PresentState = STATE_MACHINE.READ_DATA_STATE
             Case STATE_MACHINE.READ_DATA_STATE
                 Try
@@ -540,7 +540,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
-                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -559,7 +559,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
             Case STATE_MACHINE.PREP_FOR_ERASE_AND_WRITE_SECTOR_STATE
                 tmrStateMachine.Interval = 1
-                lblStatus.Text = "Sending the SN Data to the Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString 'Basically done so that the processor location is not over written each sector.
+                lblStatus.Text = "Sending the SN Data to the Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName 'Basically done so that the processor location is not over written each sector.
 
                 ' Only sector 0 is written. COMPLETE_ERASE_AND_WRITE_SECTOR_STATE goes straight on
                 ' to normal programming mode instead of moving to another sector.
@@ -575,7 +575,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
                 m_PresentState = STATE_MACHINE.ERASE_SECTOR_STATE
             Case STATE_MACHINE.ERASE_SECTOR_STATE
-                lblStatus.Text = "Erasing Sector " + PresentSector.ToString + " from Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Erasing Sector " + PresentSector.ToString + " from Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -595,7 +595,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE
-                lblStatus.Text = "Writing Sector " + PresentSector.ToString + " to Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString + "   (" + Hex(Dim_byteCharArray_index / 2).Trim.PadLeft(4, "0"c) + ")"
+                lblStatus.Text = "Writing Sector " + PresentSector.ToString + " to Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName + "   (" + Hex(Dim_byteCharArray_index / 2).Trim.PadLeft(4, "0"c) + ")"
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -625,7 +625,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 'This process is very slow, so we only want to do one packet per state
                 'this lets other things run while we process them here as part of the main
                 'string.
-                lblStatus.Text = "Writing Sector " + PresentSector.ToString + " to Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString + "   (" + Hex(Dim_byteCharArray_index / 2).Trim.PadLeft(4, "0"c) + ")"
+                lblStatus.Text = "Writing Sector " + PresentSector.ToString + " to Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName + "   (" + Hex(Dim_byteCharArray_index / 2).Trim.PadLeft(4, "0"c) + ")"
                 Try
                     m_EngineSerialPortAccess.m_comPort.Write(m_EngineSerialPortAccess.m_byteCharArray, Dim_byteCharArray_index, BLOCK_SIZE)
                 Catch ex As Exception 'should not error here
@@ -654,7 +654,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
 
-                    lblStatus.Text = "Verifing Sector " + PresentSector.ToString + " from Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                    lblStatus.Text = "Verifing Sector " + PresentSector.ToString + " from Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                     Me.Update()
                 Catch ex As Exception
                     Me.UseWaitCursor = False
@@ -697,7 +697,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 tmrStateMachine.Interval = 1
                 lblRetryRate.Text = ""
 
-                lblStatus.Text = "Verifing Sector " + PresentSector.ToString + " from Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Verifing Sector " + PresentSector.ToString + " from Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -738,7 +738,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 ' The remaining commands run at a 250 ms tick.
                 tmrStateMachine.Interval = 250
 
-                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -756,7 +756,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SET_SCS_MODE_3RD_TIME_STATE
-                lblStatus.Text = "Setting SCS mode of TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -775,7 +775,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
             Case STATE_MACHINE.SEND_STARTUP_STATE
                 'startup command (address must be exact for programming mode
-                lblStatus.Text = "Sending startup using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending startup using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -793,7 +793,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SEND_FEATURE_RESET_STATE
-                lblStatus.Text = "Sending Feature Reset using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Feature Reset using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -818,7 +818,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     End If
                 End Try
             Case STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
-                lblStatus.Text = "Setting TIU scan enable using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting TIU scan enable using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -857,7 +857,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 End Try
 
             Case STATE_MACHINE.COMPLETE_STATE
-                lblStatus.Text = "Completed Sending Serial Number Data to Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Completed Sending Serial Number Data to Engine using TIU on " + m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 System.Media.SystemSounds.Exclamation.Play()

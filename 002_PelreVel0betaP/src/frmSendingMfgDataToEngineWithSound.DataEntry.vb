@@ -145,23 +145,23 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
         End If
 
         'Now update the app setting with the entered data
-        My.Settings.MfgDataCustomerName = txtCustomerName.Text.ToString
+        My.Settings.MfgDataCustomerName = txtCustomerName.Text
         ' These saves run even when validation failed, so rejected entries still come back on the
         ' next Load.
-        My.Settings.MfgDataAddress1 = txtAddress1.Text.ToString
-        My.Settings.MfgDataAddress2 = txtAddress2.Text.ToString
-        My.Settings.MfgDataCity = txtCity.Text.ToString
-        My.Settings.MfgDataState = txtState.Text.ToString
-        My.Settings.MfgDataZip = txtZip.Text.ToString
-        My.Settings.MfgDataEmail = txtEmail.Text.ToString
-        My.Settings.MfgDataTelephone = txtPhoneNumber.Text.ToString
-        My.Settings.MfgDataCabNumber = txtEngineCabNumber.Text.ToString
-        My.Settings.MfgDataRoadName = txtEngineRoadName.Text.ToString
-        My.Settings.MfgDataEngineName = txtEngineName.Text.ToString
-        My.Settings.MfgDataMELMEZAProductNumber = txtMELMEZAProductNumber.Text.ToString
-        My.Settings.MfgDataPCBRevisionData = txtPCBRevData.Text.ToString
-        My.Settings.MfgDataSoundFilename = txtSoundFilename.Text.ToString
-        My.Settings.MfgDataDspCodeFilename = txtDSPFilename.Text.ToString
+        My.Settings.MfgDataAddress1 = txtAddress1.Text
+        My.Settings.MfgDataAddress2 = txtAddress2.Text
+        My.Settings.MfgDataCity = txtCity.Text
+        My.Settings.MfgDataState = txtState.Text
+        My.Settings.MfgDataZip = txtZip.Text
+        My.Settings.MfgDataEmail = txtEmail.Text
+        My.Settings.MfgDataTelephone = txtPhoneNumber.Text
+        My.Settings.MfgDataCabNumber = txtEngineCabNumber.Text
+        My.Settings.MfgDataRoadName = txtEngineRoadName.Text
+        My.Settings.MfgDataEngineName = txtEngineName.Text
+        My.Settings.MfgDataMELMEZAProductNumber = txtMELMEZAProductNumber.Text
+        My.Settings.MfgDataPCBRevisionData = txtPCBRevData.Text
+        My.Settings.MfgDataSoundFilename = txtSoundFilename.Text
+        My.Settings.MfgDataDspCodeFilename = txtDSPFilename.Text
 
     End Sub
 

@@ -113,7 +113,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     If dlgOpenSoundFile.FileName.Length < 47 Then
                         lblFileLoaded.Text = dlgOpenSoundFile.FileName
                     Else
-                        lblFileLoaded.Text = "..." & Microsoft.VisualBasic.Right(dlgOpenSoundFile.FileName.ToString, 47)
+                        lblFileLoaded.Text = "..." & Microsoft.VisualBasic.Right(dlgOpenSoundFile.FileName, 47)
                     End If
 
                     lblFileType.Text = m_MELMEZASoundFileAccess.m_fileEngineType
@@ -244,7 +244,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 'Search for TIU connection for both the selected port and auto selecting others
 
                 'Set status to searching on selected port to notify user of searching progress
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(tiuSearchCount, ".")
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(tiuSearchCount, ".")
 
                 tiuSearchCount = tiuSearchCount + 1     'Used to pad the lblSTatus
 
@@ -283,7 +283,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             Case STATE_MACHINE.GET_PASSWORD_STATE
 
                 'This routine implements the password entry processing pass. 
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString                'Highlights the get serial numbers panel
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName                'Highlights the get serial numbers panel
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -302,15 +302,15 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = True
-                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName
 
 
                 ' Once saved, ComPort is no longer "Auto", so later OPEN_PORT passes use this port
                 ' directly instead of cycling through the list.
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString  'Save the COM port used into the settings
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName  'Save the COM port used into the settings
 
                 'This routine implements the disable scanning command pass for the TIU.  
-                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -348,7 +348,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements looking for engines in the track after TIU is connection and scanning is disabled. 
 
-                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -402,7 +402,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the set working address command pass. N
 
-                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -433,7 +433,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine sets the SCS mode for the TIU. It needs to be set before sending SCS commands.
 
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -462,7 +462,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the set throttle off command pass. The TIU sets the throttle value off.
 
-                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -494,7 +494,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the set volume for each motor to off command pass.
 
-                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -522,7 +522,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the set lights off command pass. The TIU sets the light state off.
 
-                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -550,7 +550,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             Case STATE_MACHINE.SET_QUALITY_STATE
 
                 'This routine implements the set quality pass for the TIU.
-                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -597,7 +597,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine determines the long address support of the TIU.
 
-                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -625,7 +625,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine determines the extended address support of the TIU.
 
-                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -655,7 +655,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine gets the engine type.
 
-                lblStatus.Text = "Getting Engine type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting Engine type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -753,7 +753,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine gets the engine memory size in the engine. Then it verifies if the file size is compatible.
 
-                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -815,7 +815,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the transfer manufacturing data command pass.
 
-                lblStatus.Text = "Transfer SN Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Transfer SN Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -857,7 +857,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the dealer info insertion command pass.
 
-                lblStatus.Text = "Sending Loader Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Loader Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -887,7 +887,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the transfer odometer data command pass.
 
-                lblStatus.Text = "Transfer Odometer Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Transfer Odometer Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -920,7 +920,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the transfer Chrono data command pass.
 
-                lblStatus.Text = "Transfer Chrono Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Transfer Chrono Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -983,7 +983,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the calculate checksum data command pass.
 
-                lblStatus.Text = "Calculate Checksum Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Calculate Checksum Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1028,7 +1028,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
             Case STATE_MACHINE.READ_BOILER_EIS_FIELD_STATE
 
                 'This routine implements the read EIS Field data command pass. Boiler is set at 800bps (ff)
-                lblStatus.Text = "Reading the Boiler EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Reading the Boiler EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1060,7 +1060,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the read EIS Field data command pass.
 
-                lblStatus.Text = "Reading Flash EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Reading Flash EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1089,7 +1089,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the set fast programming mode command pass.
 
-                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1130,7 +1130,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine checks the 1 M Flash type
 
-                lblStatus.Text = "Checking 1 MB Flash Type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking 1 MB Flash Type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1159,13 +1159,13 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
 
                 'This routine sets up the initial information for the reading of data format command pass.
-                lblStatus.Text = "Sending the Sound File to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending the Sound File to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 ' Uses the same scheme as the file label, with 65 characters.
                 If dlgOpenSoundFile.FileName.Length < 65 Then
                     lblFileName.Text = dlgOpenSoundFile.FileName
                 Else
-                    lblFileName.Text = "..." & Microsoft.VisualBasic.Right(dlgOpenSoundFile.FileName.ToString, 65)
+                    lblFileName.Text = "..." & Microsoft.VisualBasic.Right(dlgOpenSoundFile.FileName, 65)
                 End If
 
                 'Switch display to transfer screen
@@ -1248,7 +1248,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 ' The start time is read here, so the total in COMPLETE_STATE covers the sector
                 ' writes and everything after them, not the search.
                 timeCountOld = TimeOfDay  'Save starting time to allow total time calculation
-                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString    'Display the time the load started on the screen
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString    'Display the time the load started on the screen
 
                 ' The setting is multiplied by the whole thousands in the content length, and the
                 ' result is added as minutes below. With 0.02 and 1,500,999 characters: 1500 ×
@@ -1285,7 +1285,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 End If
 
                 lblStatus.Text = "Erasing Sector " & sectorIndex.ToString & " of " & maxSectorNum.ToString & _
-                    " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                    " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1322,7 +1322,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 '   cleared (control-Q), then the transfer of the next set of characters resumes.
 
                 lblStatus.Text = "Writing Sector " & sectorIndex.ToString & " of " & maxSectorNum.ToString & _
-                    " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & _
+                    " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "    (" & _
                     Hex(sendAddress / 2).Trim.PadLeft(6, "0") & ")"
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1398,7 +1398,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
 
                 lblStatus.Text = "Writing Sector " & sectorIndex.ToString & " of " & maxSectorNum.ToString & _
-                   " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & _
+                   " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "    (" & _
                    Hex(sendAddress / 2).Trim.PadLeft(6, "0") & ")"
 
 
@@ -1460,7 +1460,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     'Move to the verify sector state next.
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
                     lblStatus.Text = "Verifing Sector " & sectorIndex.ToString & " of " & maxSectorNum.ToString & _
-                    " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                    " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                     Me.Update()                'Forces status to update for the user
 
@@ -1521,7 +1521,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 lblRetryRate.Text = ""
 
                 lblStatus.Text = "Verifing Sector " & sectorIndex.ToString & " of " & maxSectorNum.ToString & _
-                " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1604,7 +1604,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 'Set execution speed to 100% for EE stuff
                 tmrStateMachine.Interval = 1    'Set max sending speed to actual send speed (45 sector per minute)
 
-                lblStatus.Text = "Sending HO Engine EE data using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & _
+                lblStatus.Text = "Sending HO Engine EE data using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & _
                     Hex(ho_EEBaseAddress).Trim.PadLeft(2, "0") & ")"
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
@@ -1675,7 +1675,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the set normal programming mode command pass.
 
-                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1712,7 +1712,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the erase parameter sectors command pass.
 
-                lblStatus.Text = "Erase Parameter Sectors from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Erase Parameter Sectors from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1753,7 +1753,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the set working address command pass. N
 
-                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1786,7 +1786,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine sets the SCS mode for the TIU. It needs to be set before sending SCS commands.
 
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1817,7 +1817,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 'This routine implements the send startup command pass. Some engine types require the shutdown before 
                 '   the startup so send the shutdown command first.
 
-                lblStatus.Text = "Sending shutdown using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending shutdown using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1846,7 +1846,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the send feature reset command pass.
 
-                lblStatus.Text = "Sending Feature Reset using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Feature Reset using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1884,7 +1884,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the set TIU scan enable command pass.
 
-                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1942,7 +1942,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                 'This routine implements the last state. Its purpose is to leave the system in a known configuration. 
 
-                lblStatus.Text = "Completed Sending Sound file to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Completed Sending Sound file to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()                'Forces status to update for the user
@@ -1967,7 +1967,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 End If
 
                 MsgBox("Sending the Serial Number Data and the" & vbNewLine & "Sound File to the Engine is Complete!" & vbNewLine _
-     & vbNewLine & "Completed at: " & TimeOfDay.ToShortTimeString.ToString & vbNewLine & "Total time was " & totalMinutes.ToString & " minutes.", _
+     & vbNewLine & "Completed at: " & TimeOfDay.ToShortTimeString & vbNewLine & "Total time was " & totalMinutes.ToString & " minutes.", _
                          MsgBoxStyle.Information)
 
 

@@ -117,7 +117,7 @@ Partial Public Class frmSendingSNToEngineFromFile
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 ' The dot trail grows with each attempt: with totalWait at 3, " ".PadRight(3,
                 ' "."c) yields " ..".
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(totalWait, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(totalWait, "."c)
 
                 ' The warning appears on the 51st attempt, because the count goes from 0 to 51
                 ' before the test passes. The count then restarts at 0 and the search keeps going.
@@ -151,7 +151,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.GET_PASSWORD_STATE
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -167,11 +167,11 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.SCAN_DISABLE_STATE
-                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName
                 ' From here on, OPEN_PORT_STATE opens this port directly instead of rotating
                 ' through the port list.
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString
-                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
+                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -199,7 +199,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 ' Checking for Engine 
-                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -247,7 +247,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.SET_WORKING_ADDRESS_STATE
                 lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " &
-                    m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                    m_EngineSerialPortAccess.m_comPort.PortName
 
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -266,7 +266,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 End Try
 
             Case STATE_MACHINE.SET_SCS_MODE_STATE
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -284,7 +284,7 @@ Partial Public Class frmSendingSNToEngineFromFile
             Case STATE_MACHINE.SET_THROTTLE_STATE
                 ' Set the throttle value so we don't have sound and movement at an unexpected time
                 ' Good to do this first as the engine THINKS the previous throttle and direction are still set.
-                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -302,7 +302,7 @@ Partial Public Class frmSendingSNToEngineFromFile
             Case STATE_MACHINE.SET_VOLUME_STATE
                 ' Set the volume value so we don't have sound at a wrong volume
                 ' OR if we catch the engine right, it will freak out as it restarts
-                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -320,7 +320,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.SET_LIGHTS_STATE
                 ' Set the lights value so we don't have anything unexpected up front.
-                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -337,7 +337,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.SET_QUALITY_STATE
-                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -370,7 +370,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.GET_ENGINE_TYPE_STATE
                 ' Get the setting for the engine type
-                lblStatus.Text = "Getting engine type of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting engine type of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -389,7 +389,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
-                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 Me.Update()
 
 
@@ -407,7 +407,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
                 ' Get the setting for the Extended address
-                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -424,7 +424,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
-                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 Me.Update()
 
 
@@ -450,7 +450,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 pnlProgramming.Visible = False
                 pnlStatus.Visible = False
                 pnlShowData.Visible = True
-                lblStatus.Text = "Getting the SN Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting the SN Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 m_errorMsg = ""
                 m_stateRetryCount = RETRY_COUNT
                 m_PresentState = STATE_MACHINE.READ_MFG_DATA_STATE
@@ -458,7 +458,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.READ_MFG_DATA_STATE
                 ' Get the factory settings for the engine
-                lblStatus.Text = "Getting the SN Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting the SN Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -479,7 +479,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 End Try
 
             Case STATE_MACHINE.DISPLAY_MFG_DATA_STATE
-                lblStatus.Text = "Displaying the SN Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Displaying the SN Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -505,7 +505,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Me.Update()
 
             Case STATE_MACHINE.READ_LOADER_DATA_STATE
-                lblStatus.Text = "Getting the Loader Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting the Loader Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -525,7 +525,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 End Try
 
             Case STATE_MACHINE.DISPLAY_LOADER_DATA_STATE
-                lblStatus.Text = "Displaying the Loader Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Displaying the Loader Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -555,7 +555,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 End Try
 
             Case STATE_MACHINE.READ_DSP_CODE_DATA_STATE
-                lblStatus.Text = "Getting Flash Code Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting Flash Code Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -572,7 +572,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.DISPLAY_DSP_CODE_DATA_STATE
-                lblStatus.Text = "Displaying Flash Code Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Displaying Flash Code Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -587,7 +587,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.SET_SCS_MODE_2ND_TIME_STATE
                 ' Make sure the SCS mode is set
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -604,7 +604,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.SEND_STARTUP_STATE
                 ' Send the startup command
-                lblStatus.Text = "Sending startup using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending startup using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -621,7 +621,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.SEND_FEATURE_RESET_STATE
                 ' Send the Feature Reset
-                lblStatus.Text = "Sending Feature Reset using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Feature Reset using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -644,7 +644,7 @@ Partial Public Class frmSendingSNToEngineFromFile
             ' the last engine command because polling has to be off while data is sent.
             Case STATE_MACHINE.SCAN_ENABLE_STATE
                 ' Enable the scan !
-                lblStatus.Text = "Enabling the Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Enabling the Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 Me.Update()
 
                 Try
@@ -667,7 +667,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 If m_EngineSerialPortAccess.m_comPort.IsOpen = True Then m_EngineSerialPortAccess.m_comPort.Close()
 
                 lblNote.Text = "NOTE: This information reflects the present engine's serial number."
-                lblStatus.Text = "Displaying the Serial Number Data from the Engine and TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Displaying the Serial Number Data from the Engine and TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 btnCancel.Visible = False
                 btnSendDataToEngine.Visible = True
                 btnExit.Visible = True

@@ -118,7 +118,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Dim tiuResponse As String
                 ' " ".PadRight(dummy, ".") gives a leading space followed by dots. The dots grow
                 ' by one per attempt, for example 4 gives " ...".
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(dummy, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(dummy, "."c)
                 dummy += 1
                 ' After 50 search ticks the user is warned once, and the count starts over.
                 If dummy > 50 Then
@@ -148,7 +148,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 End Try
 
             Case STATE_MACHINE.GET_PASSWORD_STATE
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -163,11 +163,11 @@ Partial Public Class frmSendingSNToEngineFromFile
             Case STATE_MACHINE.SCAN_DISABLE_STATE
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = True
-                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName
                 ' Changing this setting makes OPEN_PORT_STATE use this port from now on, including
                 ' when the search is restarted.
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString
-                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
+                lblStatus.Text = "Disabling Scan using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -190,7 +190,7 @@ Partial Public Class frmSendingSNToEngineFromFile
             Case STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 Dim noOfEnginesFound As Integer
 
-                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -233,7 +233,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.SET_WORKING_ADDRESS_STATE
-                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -252,7 +252,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 End Try
 
             Case STATE_MACHINE.SET_SCS_MODE_STATE
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -271,7 +271,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.SET_THROTTLE_STATE
-                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting throttle off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -290,7 +290,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.SET_VOLUME_STATE
-                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -309,7 +309,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.SET_LIGHTS_STATE
-                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -330,7 +330,7 @@ Partial Public Class frmSendingSNToEngineFromFile
             Case STATE_MACHINE.SET_QUALITY_STATE
                 Dim quality As Integer
 
-                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -361,7 +361,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.GET_ENGINE_TYPE_STATE
-                lblStatus.Text = "Getting engine type of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting engine type of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -381,7 +381,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
-                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -400,7 +400,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
-                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -419,7 +419,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
-                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine Engine memory size with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -450,12 +450,12 @@ Partial Public Class frmSendingSNToEngineFromFile
 
                 ' readLocation is shown as at least four hex digits, for example 256 gives "0100".
                 lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & _
-                                 m_EngineSerialPortAccess.m_comPort.PortName.ToString & _
+                                 m_EngineSerialPortAccess.m_comPort.PortName & _
                                  "   (" & Hex$(readLocation).Trim.PadLeft(4, "0"c) & ")"
                 m_PresentState = STATE_MACHINE.READ_MFG_DATA_STATE
 
             Case STATE_MACHINE.READ_MFG_DATA_STATE
-                lblStatus.Text = "Getting the SN Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Getting the SN Data from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -494,7 +494,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 pbSendData.Value = 0
 
                 lblStatus.Text = "Getting the Existing Sector Data from the Engine using TIU on " & _
-                                 m_EngineSerialPortAccess.m_comPort.PortName.ToString & _
+                                 m_EngineSerialPortAccess.m_comPort.PortName & _
                                  "   (" & Hex$(readLocation).Trim.PadLeft(4, "0"c) & ")"
                 m_PresentState = STATE_MACHINE.READ_DATA_STATE
 
@@ -549,7 +549,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
 
             Case STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
-                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -572,7 +572,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 ' Restores the 1 ms pace after a slowed retry pass.
                 tmrSendDataStateMachine.Interval = 1
 
-                lblStatus.Text = "Sending the SN Data to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending the SN Data to the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 ' Only sector 0 is erased, written and verified in this sequence.
                 sectorNumber = 0
                 m_errorMsg = ""
@@ -584,7 +584,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.ERASE_SECTOR_STATE
                 lblStatus.Text = "Erasing Sector " & sectorNumber.ToString & _
-                                 " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -606,7 +606,7 @@ Partial Public Class frmSendingSNToEngineFromFile
             Case STATE_MACHINE.BEGIN_WRITE_SECTOR_STATE
 
                 lblStatus.Text = "Writing Sector " & sectorNumber.ToString & _
-                                 " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & _
+                                 " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & _
                                  "   (" & Hex$(curLocation / 2).Trim.PadLeft(4, "0"c) & ")"
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
@@ -637,7 +637,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.WRITE_SECTOR_DATA_STATE
                 lblStatus.Text = "Writing Sector " & sectorNumber.ToString & _
-                                 " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & _
+                                 " to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & _
                                  "   (" & Hex$(curLocation / 2).Trim.PadLeft(4, "0"c) & ")"
                 Try
                     ' Sends one BLOCK_SIZE slice per tick, starting at curLocation. A write error
@@ -668,7 +668,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
                     lblStatus.Text = "Verifing Sector " & sectorNumber.ToString & _
-                                     " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                     " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                     Me.Update()
                 Catch ex As Exception
                     ' After three failed checks, the whole sector is redone from the erase step.
@@ -708,7 +708,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 lblRetryRate.Text = ""
 
                 lblStatus.Text = "Verifing Sector " & sectorNumber.ToString & _
-                                 " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 " from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -746,7 +746,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                 ' All steps after programming run on a 250 ms tick.
                 tmrSendDataStateMachine.Interval = 250
 
-                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -787,7 +787,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.COMPLETE_STATE
                 lblNote.Text = "NOTE: This information reflects the last serial number programmed."
-                lblStatus.Text = "Completed Sending Serial Number Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Completed Sending Serial Number Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 

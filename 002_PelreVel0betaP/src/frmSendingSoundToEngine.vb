@@ -108,7 +108,7 @@ Public Class frmSendingSoundToEngine
                     If dlgOpenSoundFile.FileName.Length < 47 Then
                         lblFileLoaded.Text = dlgOpenSoundFile.FileName
                     Else
-                        lblFileLoaded.Text = "..." & Microsoft.VisualBasic.Right(dlgOpenSoundFile.FileName.ToString, 47)
+                        lblFileLoaded.Text = "..." & Microsoft.VisualBasic.Right(dlgOpenSoundFile.FileName, 47)
                     End If
                     lblFileType.Text = m_MELMEZASoundFileAccess.m_fileEngineType
                     lblFileMemory.Text = m_MELMEZASoundFileAccess.m_fileMemorySize
@@ -192,7 +192,7 @@ Public Class frmSendingSoundToEngine
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 ' The suffix is one space padded with dots to searchCount characters, so it grows
                 ' each try. Example: searchCount 4 gives " ...".
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString & " ".PadRight(searchCount, "."c)
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(searchCount, "."c)
                 searchCount = searchCount + 1
                 ' After 51 tries the user is warned and the count starts again; the search itself
                 ' does not stop.
@@ -219,7 +219,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.GET_PASSWORD_STATE
-                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Unlocking the TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -232,12 +232,12 @@ Public Class frmSendingSoundToEngine
             Case STATE_MACHINE.SCAN_DISABLE_STATE
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = True
-                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblTIUFound.Text = "TIU FOUND ON " & m_EngineSerialPortAccess.m_comPort.PortName
                 ' The found port is saved over the setting, so later runs open it directly instead
                 ' of scanning, unless the setting is set back to "Auto".
-                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                My.Settings.ComPort = m_EngineSerialPortAccess.m_comPort.PortName
                 lblStatus.Text = "Disabling Scan using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -265,7 +265,7 @@ Public Class frmSendingSoundToEngine
 
             Case STATE_MACHINE.CHECK_FOR_ENGINES_STATE
                 lblStatus.Text = "Checking for Engine using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -316,7 +316,7 @@ Public Class frmSendingSoundToEngine
 
             Case STATE_MACHINE.SET_WORKING_ADDRESS_STATE
                 lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -336,7 +336,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.SET_SCS_MODE_STATE
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -356,7 +356,7 @@ Public Class frmSendingSoundToEngine
 
             Case STATE_MACHINE.SET_THROTTLE_STATE
                 lblStatus.Text = "Setting throttle off using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -377,7 +377,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.SET_VOLUME_STATE
-                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting volume off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -395,7 +395,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.SET_LIGHTS_STATE
-                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting lights off using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -413,7 +413,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.SET_QUALITY_STATE
-                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking quality of connection using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -447,7 +447,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.LONG_ADDRESS_SUPPORT_STATE
-                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine long address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -465,7 +465,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.EXTENDED_ADDRESS_SUPPORT_STATE
-                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Determine extended address support with TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -484,7 +484,7 @@ Public Class frmSendingSoundToEngine
 
             Case STATE_MACHINE.GET_ENGINE_TYPE_STATE
                 lblStatus.Text = "Getting Engine type using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -578,7 +578,7 @@ Public Class frmSendingSoundToEngine
 
             Case STATE_MACHINE.ENGINE_MEMORY_SIZE_STATE
                 lblStatus.Text = "Determine Engine memory size with TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -633,7 +633,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.TRANSFER_MFG_DATA_STATE
-                lblStatus.Text = "Transfer Mfg Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Transfer Mfg Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -657,7 +657,7 @@ Public Class frmSendingSoundToEngine
 
             Case STATE_MACHINE.DEALER_INSERT_LOADER_INFO_STATE
 
-                lblStatus.Text = "Sending Loader Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Loader Data to Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -677,7 +677,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.TRANSFER_ODOMETER_DATA_STATE
-                lblStatus.Text = "Transfer Odometer Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Transfer Odometer Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -695,7 +695,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.TRANSFER_CHRONOMETER_DATA_STATE
-                lblStatus.Text = "Transfer Chrono Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Transfer Chrono Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -712,7 +712,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.CALCULATE_CHECKSUM_STATE
-                lblStatus.Text = "Calculate Checksum Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Calculate Checksum Data from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -730,7 +730,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.READ_BOILER_EIS_FIELD_STATE
-                lblStatus.Text = "Reading the Boiler EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Reading the Boiler EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -751,7 +751,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.READ_EIS_FIELD_STATE
-                lblStatus.Text = "Reading the Sound File EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Reading the Sound File EIS fields from the Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -770,7 +770,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.SET_FAST_PROGRAMMING_MODE_STATE
-                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to fast programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -793,7 +793,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.GET_1M_FLASH_TYPE_STATE
-                lblStatus.Text = "Checking 1 MB Flash Type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Checking 1 MB Flash Type using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -814,13 +814,13 @@ Public Class frmSendingSoundToEngine
                 ' SET_NORMAL_PROGRAMMING_MODE_STATE puts back 250 ms.
                 tmrStateMachine.Interval = 1
                 lblStatus.Text = "Sending the Sound File to the Engine using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 ' This is the same cut as in LOAD_FILE_STATE, but keeping 65 characters, for the
                 ' wider label.
                 If dlgOpenSoundFile.FileName.Length < 65 Then
                     lblFileName.Text = dlgOpenSoundFile.FileName
                 Else
-                    lblFileName.Text = "..." & Microsoft.VisualBasic.Right(dlgOpenSoundFile.FileName.ToString, 65)
+                    lblFileName.Text = "..." & Microsoft.VisualBasic.Right(dlgOpenSoundFile.FileName, 65)
                 End If
                 pnlInstructions.Visible = False
                 pnlStatus.Visible = False
@@ -859,7 +859,7 @@ Public Class frmSendingSoundToEngine
                 sector = 0
                 pbSendDataTotal.Minimum = 0
                 startTime = TimeOfDay
-                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString.ToString
+                lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
                 ' The stored rate is multiplied by the file length in thousands of characters and
                 ' shown as minutes, the unit COMPLETE_STATE stores. Example: a rate of 0.02 with
                 ' 3,000,000 characters gives 0.02 × 3000 = 60 minutes, rounded to a whole number
@@ -880,7 +880,7 @@ Public Class frmSendingSoundToEngine
 
                 lblStatus.Text = "Erasing Sector " & sector.ToString & " of " _
                                  & sectorNumber.ToString & " from Engine using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -937,7 +937,7 @@ Public Class frmSendingSoundToEngine
                 ' it, in six hex digits. Example: writeAddress 4096 is shown as (000800).
                 lblStatus.Text = "Writing Sector " & sector.ToString & " of " _
                                 & sectorNumber.ToString & " to Engine using TIU on " _
-                                & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & Hex(writeAddress / 2).Trim.PadLeft(6, "0"c) & ")"
+                                & m_EngineSerialPortAccess.m_comPort.PortName & "    (" & Hex(writeAddress / 2).Trim.PadLeft(6, "0"c) & ")"
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -984,7 +984,7 @@ Public Class frmSendingSoundToEngine
             Case STATE_MACHINE.WRITE_SECTOR_DATA_STATE
                 lblStatus.Text = "Writing Sector " & sector.ToString & " of " _
                                  & sectorNumber.ToString & " to Engine using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "    (" & Hex(writeAddress / 2).Trim.PadLeft(6, "0"c) & ")"
+                                 & m_EngineSerialPortAccess.m_comPort.PortName & "    (" & Hex(writeAddress / 2).Trim.PadLeft(6, "0"c) & ")"
 
                 Try
                     ' The block interval is worked out only on the first attempt at a sector. On
@@ -1029,7 +1029,7 @@ Public Class frmSendingSoundToEngine
                     m_PresentState = STATE_MACHINE.VERIFY_SECTOR_STATE
                     lblStatus.Text = "Verifing Sector " & sector.ToString & " of " _
                                      & sectorNumber.ToString & " from Engine using TIU on " _
-                                     & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                     & m_EngineSerialPortAccess.m_comPort.PortName
                     Me.Update()
 
                 Catch ex As Exception
@@ -1068,7 +1068,7 @@ Public Class frmSendingSoundToEngine
                 lblRetryRate.Text = ""
                 lblStatus.Text = "Verifing Sector " & sector.ToString & " of " _
                                  & sectorNumber.ToString & " from Engine using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -1120,7 +1120,7 @@ Public Class frmSendingSoundToEngine
                 tmrStateMachine.Interval = 1
                 Dim segmentOffset As Integer
                 lblStatus.Text = "Sending HO Engine EE data using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString & "   (" & Hex(eiIndex).Trim.PadLeft(2, "0"c) & ")"
+                                 & m_EngineSerialPortAccess.m_comPort.PortName & "   (" & Hex(eiIndex).Trim.PadLeft(2, "0"c) & ")"
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -1156,7 +1156,7 @@ Public Class frmSendingSoundToEngine
             Case STATE_MACHINE.SET_NORMAL_PROGRAMMING_MODE_STATE
                 ' Command states after programming run at the form's usual 250 ms.
                 tmrStateMachine.Interval = 250
-                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Change to normal programming mode for Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
 
@@ -1184,7 +1184,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.ERASE_PARAMETER_SECTORS_STATE
-                lblStatus.Text = "Erase Parameter Sectors from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Erase Parameter Sectors from Engine using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -1215,7 +1215,7 @@ Public Class frmSendingSoundToEngine
             ' returning the engine to normal operation.
             Case STATE_MACHINE.SET_WORKING_ADDRESS_2_STATE
                 lblStatus.Text = "Setting working engine address " & m_engineAddressDisplay & " using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -1233,7 +1233,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.SET_SCS_MODE_2_STATE
-                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting SCS mode of TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -1250,7 +1250,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.SEND_STARTUP_STATE
-                lblStatus.Text = "Sending shutdown using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending shutdown using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -1268,7 +1268,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.SEND_FEATURE_RESET_STATE
-                lblStatus.Text = "Sending Feature Reset using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Sending Feature Reset using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -1292,7 +1292,7 @@ Public Class frmSendingSoundToEngine
                 End Try
 
             Case STATE_MACHINE.SET_TIU_SCAN_ENABLE_STATE
-                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                lblStatus.Text = "Setting TIU scan enable using TIU on " & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 Try
@@ -1312,7 +1312,7 @@ Public Class frmSendingSoundToEngine
 
             Case STATE_MACHINE.COMPLETE_STATE
                 lblStatus.Text = "Completed Sending Sound file to Engine using TIU on " _
-                                 & m_EngineSerialPortAccess.m_comPort.PortName.ToString
+                                 & m_EngineSerialPortAccess.m_comPort.PortName
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
                 lblPowerWarning.Visible = False
@@ -1335,7 +1335,7 @@ Public Class frmSendingSoundToEngine
                     My.Settings.Average1KBSendTimeInSec = (My.Settings.Average1KBSendTimeInSec + newTim) / 2
                 End If
                 MsgBox("Sending the Sound File to the Engine Complete!" _
-                        & vbCrLf & vbCrLf & "Completed at: " & TimeOfDay.ToShortTimeString.ToString & vbCrLf _
+                        & vbCrLf & vbCrLf & "Completed at: " & TimeOfDay.ToShortTimeString & vbCrLf _
                         & "Total time was " & tim.ToString & " minutes.", _
                         MsgBoxStyle.Information)
                 m_PresentState = STATE_MACHINE.CANCEL_STATE

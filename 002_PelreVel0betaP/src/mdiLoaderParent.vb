@@ -216,7 +216,7 @@ Public Class mdiLoaderParent
 
     End Sub
     Private Sub mdiLoaderParent_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.Text = My.Application.Info.Title.ToString
+        Me.Text = My.Application.Info.Title
 
         Dim Names() As String
 
@@ -413,7 +413,7 @@ Public Class mdiLoaderParent
 
             ReDim sTemp(My.Computer.Ports.SerialPortNames.Count - 1)
             For l As Integer = 0 To My.Computer.Ports.SerialPortNames.Count - 1
-                sTemp(l) = My.Computer.Ports.SerialPortNames(l).ToString
+                sTemp(l) = My.Computer.Ports.SerialPortNames(l)
             Next
 
             Array.Sort(sTemp)
