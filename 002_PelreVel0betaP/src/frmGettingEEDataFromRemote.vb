@@ -211,8 +211,8 @@ Public Class frmGettingEEDataFromRemote
                 lblStartTime.Text = "Started at: " & TimeOfDay.ToShortTimeString
                 ' The bars are only set up when starting from address 0. CurrentAddress goes back
                 ' to START_ADDRESS after the last block.
-                If (CurrentAddress = 0) Then
-                    CurrentAddress = 0            'Reset for next time.
+                If (CurrentAddress = START_ADDRESS) Then
+                    CurrentAddress = START_ADDRESS            'Reset for next time.
                     pbSendData.Minimum = 0
                     pbSendData.Maximum = END_ADDRESS
                     pbSendDataTotal.Minimum = 0

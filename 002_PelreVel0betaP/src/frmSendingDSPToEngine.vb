@@ -1211,7 +1211,7 @@ Public Class frmSendingDSPToEngine
 
                 'Set max on progress bar so it only displays the file length of data and set the minimum so the 
                 ' progress bar only starts at the file's starting address 
-                pbSendDataTotal.Maximum = (2 * CInt(m_EngineSerialPortAccess.ConvertSectorToAddress(endSectorIndex + 1)) + 1)
+                pbSendDataTotal.Maximum = (2 * m_EngineSerialPortAccess.ConvertSectorToAddress(endSectorIndex + 1) + 1)
                 ' Both bar limits are doubled so they are in the same byte units as
                 ' currentAddress. An EIS address of 10000 hex gives a minimum of 20000 hex, and if
                 ' 18000 hex starts a sector the maximum is 30001 hex.

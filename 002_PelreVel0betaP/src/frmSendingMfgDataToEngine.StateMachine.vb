@@ -475,7 +475,7 @@ Partial Public Class frmSendingMfgDataToEngine
 
                 Block_base_index = 0
                 ' The read covers addresses from 0 up to the value returned for sector 1.
-                Block_left_to_write = CInt(m_EngineSerialPortAccess.ConvertSectorToAddress(1))
+                Block_left_to_write = m_EngineSerialPortAccess.ConvertSectorToAddress(1)
 
                 pbSendDataTotal.Minimum = 0
                 ' The total bar spans both the read and the write halves. A length of 4096 gives a

@@ -1240,7 +1240,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 ' Hex(sendAddress / 2) display shows. The bar's Maximum is therefore twice the
                 ' byte address after the last sector, plus one. If that address were 98304,
                 ' Maximum would be 196609.
-                pbSendDataTotal.Maximum = (2 * CInt(m_EngineSerialPortAccess.ConvertSectorToAddress(maxSectorNum + 1))) + 1    'Set the maximum bytes to the last that need to be addressed. Avoid calculating every time
+                pbSendDataTotal.Maximum = (2 * m_EngineSerialPortAccess.ConvertSectorToAddress(maxSectorNum + 1)) + 1    'Set the maximum bytes to the last that need to be addressed. Avoid calculating every time
 
                 sectorIndex = 0                     'set sector index to zero (this is the running count for the transfer)
                 pbSendDataTotal.Minimum = 0

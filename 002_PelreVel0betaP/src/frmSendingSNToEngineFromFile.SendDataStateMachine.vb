@@ -482,7 +482,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
                 readLocation = 0
                 ' The read covers addresses 0 up to the start address of sector 1.
-                readLastLocation = CInt(m_EngineSerialPortAccess.ConvertSectorToAddress(1))
+                readLastLocation = m_EngineSerialPortAccess.ConvertSectorToAddress(1)
                 pbSendDataTotal.Minimum = 0
                 ' The total bar spans about twice the read range plus one. The read fills roughly
                 ' the first half and the write the rest. For example, a limit of 4096 gives a

@@ -855,7 +855,7 @@ Public Class frmSendingSoundToEngine
                 ' The total bar counts character positions, the same unit as writeAddress, so the
                 ' address of the sector after the last one is doubled. Example: a converted
                 ' address of 65536 gives a maximum of 131073.
-                pbSendDataTotal.Maximum = (2 * CInt(m_EngineSerialPortAccess.ConvertSectorToAddress(sectorNumber + 1))) + 1
+                pbSendDataTotal.Maximum = (2 * m_EngineSerialPortAccess.ConvertSectorToAddress(sectorNumber + 1)) + 1
                 sector = 0
                 pbSendDataTotal.Minimum = 0
                 startTime = TimeOfDay
