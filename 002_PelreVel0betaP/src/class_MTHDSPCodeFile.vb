@@ -28,8 +28,8 @@ Public Class class_MTHDSPCodeFile
         Dim FileBytes() As Byte
         Dim tmpByte As Byte
         Dim ascValue As Integer
+        Dim byteIndex As Integer = 0
         Dim charIndex As Integer = 0
-        Dim hostIndex As Integer = 0
 
         FileBytes = My.Computer.FileSystem.ReadAllBytes(FileName)
 
@@ -54,21 +54,21 @@ Public Class class_MTHDSPCodeFile
         ' Reading File Data into the memory
 
         Try
-            For charIndex = 0 To FileBytes.Length - &H1
-                tmpByte = (FileBytes(charIndex) And &HF0) >> 4
+            For byteIndex = 0 To FileBytes.Length - &H1
+                tmpByte = (FileBytes(byteIndex) And &HF0) >> 4
                 ' Nibble to ASCII hex: 12 gives 67 'C', 3 gives 51 '3', so byte 0x3C becomes "3C".
                 ascValue = IIf(tmpByte >= 10, tmpByte + 55, tmpByte + 48)
 
-                m_dataCharSet(hostIndex) = ascValue
-                hostIndex += 1
+                m_dataCharSet(charIndex) = ascValue
+                charIndex += 1
 
-                tmpByte = FileBytes(charIndex) And &HF
+                tmpByte = FileBytes(byteIndex) And &HF
                 ascValue = IIf(tmpByte >= 10, tmpByte + 55, tmpByte + 48)
 
-                m_dataCharSet(hostIndex) = ascValue
-                hostIndex += 1
+                m_dataCharSet(charIndex) = ascValue
+                charIndex += 1
 
-            Next charIndex
+            Next byteIndex
         Catch e As Exception
             MsgBox(e.Message)
         End Try
