@@ -204,6 +204,8 @@ Public Class class_MELMEZASoundFile
                     m_HO_D = False
                     m_HO_S = False
                     m_PS3 = True
+                Else
+                    isCompatible = False
                 End If
         End Select
 

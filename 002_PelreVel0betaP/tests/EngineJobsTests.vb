@@ -119,6 +119,20 @@ Public Class EngineJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub APS3EngineRefusesASoundFileBeyondItsFourMegabytes()
+        ' A 3V O/G file (bit 5 of byte 34) of 8 MB and one byte counts as 16 MB; as text "16 MB" sorts
+        ' below the engine's "4 MB", so only the type check stops it.
+        Dim file As String = TempFile("big.melmeza")
+        Dim sound(8 * 1024 * 1024) As Byte
+        sound(34) = &H20
+        IO.File.WriteAllBytes(file, sound)
+        Dim soundFile As New class_MELMEZASoundFile
+        soundFile.ConvertFile(file)
+        Assert.Equal("16 MB", soundFile.m_fileMemorySize)
+        Assert.False(soundFile.CheckSoundFileCompatability("PS3"))
+    End Sub
+
     ''' <summary>Writes an S-record file: S0 with the tuple code, S2 records of 32 bytes from address start.</summary>
     Private Shared Sub WriteSRecord(ByVal file As String, ByVal tupleCode As Integer, ByVal data() As Byte, Optional ByVal start As Integer = 0)
         Dim lines As New List(Of String)
