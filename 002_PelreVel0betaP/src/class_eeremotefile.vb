@@ -17,11 +17,15 @@ Public Class class_EERemoteFile
             ' The whole file is read at once. Both LF and CR become commas, so every line break
             ' splits a record.
             m_dataString = My.Computer.FileSystem.ReadAllText(FileName)
+            m_dataString = Replace(m_dataString, vbCrLf, ",")
             m_dataString = Replace(m_dataString, vbLf, ",")
             m_dataString = Replace(m_dataString, vbCr, ",")
             m_dataRecords = m_dataString.Split(separators, System.StringSplitOptions.None)
-            ' The last split element is replaced by an all-F record, which serves as the end
-            ' marker.
+            ' The last split element, if empty, is replaced by an all-F record, otherwise one is
+            ' appended; it serves as the end marker.
+            If m_dataRecords(m_dataRecords.Length - 1) <> "" Then
+                ReDim Preserve m_dataRecords(m_dataRecords.Length)
+            End If
             m_dataRecords(m_dataRecords.Length - 1) = "FFFFFFFFFFFFFFFFFFFFFFFFFFFFFFFFFFFF"
 
             For Each record In m_dataRecords
@@ -33,8 +37,8 @@ Public Class class_EERemoteFile
 
                 For index = 0 To record.Length - 1
                     ' Characters are compared by ordinal, so a character passes only if it lies
-                    ' between "0" and "F".
-                    If record(index) < "0"c Or record(index) > "F"c Then
+                    ' between "0" and "9" or between "A" and "F".
+                    If record(index) < "0"c Or record(index) > "F"c Or (record(index) > "9"c And record(index) < "A"c) Then
                         Throw New ApplicationException("Application Error #2" & vbCrLf & "Remote EE Data File format incorrect." & vbCrLf & "Record (" & recordCount.ToString & ") : " & record)
                     End If
                 Next
