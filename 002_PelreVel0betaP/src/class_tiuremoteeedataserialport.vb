@@ -106,9 +106,11 @@ Public Class class_TIURemoteEEDataSerialPort
         m_comPort.ReadTimeout = 500
 
         Try
-            ' Only one Read call is made. A block that arrives in pieces gives a short length and
-            ' fails the size check.
+            ' Read is repeated until the whole block has arrived, since a block may arrive in pieces.
             length = m_comPort.Read(readBlock, 0, BlockSize)
+            Do While length < BlockSize
+                length += m_comPort.Read(readBlock, length, BlockSize - length)
+            Loop
             If length = BlockSize Then
                 For index = 0 To 3
                     addrString &= Chr(readBlock(index))
