@@ -17,11 +17,14 @@ Public Class dlgDealerInit
                 ' starts serials at 70000.
                 My.Computer.FileSystem.WriteAllText(m_newFileName, String.Empty, False)
             ElseIf rbCopyFile.Checked = True Then
-                filesFound = My.Computer.FileSystem.GetFiles("C:\Program Files\MELMEZA DCS Loader\", FileIO.SearchOption.SearchAllSubDirectories, m_newDealerNumber & ".txt")
+                filesFound = Nothing
+                If My.Computer.FileSystem.DirectoryExists("C:\Program Files\MELMEZA DCS Loader\") Then
+                    filesFound = My.Computer.FileSystem.GetFiles("C:\Program Files\MELMEZA DCS Loader\", FileIO.SearchOption.SearchAllSubDirectories, m_newDealerNumber & ".txt")
+                End If
 
                 ' Only a single exact match is copied automatically; zero or several matches fall
                 ' back to letting the user pick the file.
-                If filesFound.Count = 1 Then
+                If filesFound IsNot Nothing AndAlso filesFound.Count = 1 Then
                     My.Computer.FileSystem.CopyFile(filesFound.Item(0).ToString, m_newFileName)
                 Else
                     dlgCopyFile.FileName = m_newDealerNumber & ".txt"
