@@ -8,8 +8,8 @@ Public Class dlgDealerLogin
         Dim filesFound As ReadOnlyCollection(Of String)
 
         ' This compares strings, which orders like numbers only at six digits: "919999" is
-        ' rejected and "920000" accepted.
-        If mtxtLoginNumber.Text.Trim < "920000" Then
+        ' rejected and "920000" accepted. Shorter entries are rejected first.
+        If mtxtLoginNumber.Text.Trim.Length < 6 OrElse mtxtLoginNumber.Text.Trim < "920000" Then
             MsgBox("Invalid Dealer Number.", MsgBoxStyle.Exclamation)
             mtxtLoginNumber.Text = ""
             mtxtLoginNumber.Focus()

@@ -44,6 +44,11 @@ Public Class DealerLoginTests
                          main.mnLogin.PerformClick()
                          Assert.True(ui.Saw("Invalid Dealer Number."))
                          Assert.Equal("", Settings.DealerNumber)
+                         ' A short number is refused too, though as text "93" sorts above "920000".
+                         ui.Logins.Enqueue("93")
+                         main.mnLogin.PerformClick()
+                         Assert.False(File.Exists(DealerUi.DealerFile("93")))
+                         Assert.Equal("", Settings.DealerNumber)
 
                          ui.Logins.Enqueue("920001")
                          main.mnLogin.PerformClick()
