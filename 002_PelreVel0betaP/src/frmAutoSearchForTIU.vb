@@ -45,13 +45,17 @@ Public Class frmAutoSearchForTIU
         Dim userResponse As Short
 
         If m_PresentState <> STATE_MACHINE.CANCEL_STATE Then
+            ' Hold the timer while the prompt is up so no tick runs behind it.
+            Dim timerWasRunning As Boolean = tmrStateMachine.Enabled
+            tmrStateMachine.Enabled = False
             'Give user option to stop search or continue search.
             userResponse = MsgBox("Are you sure you want to stop" & Chr(13) & Chr(10) _
                                   & "Auto Search for TIU?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2)
 
             'If user says no, cancel the close and continue the search.
             If userResponse = vbNo Then
-                ' The timer is left as it was, so a running search carries on.
+                ' The timer is put back as it was, so a running search carries on.
+                tmrStateMachine.Enabled = timerWasRunning
                 e.Cancel = True
                 Exit Sub
             End If
@@ -107,7 +111,7 @@ Public Class frmAutoSearchForTIU
                         comNumInd = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         comNumInd -= 1
-                        If comNumInd < 0 Then
+                        If comNumInd < 0 OrElse comNumInd >= My.Computer.Ports.SerialPortNames.Count Then
                             comNumInd = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
