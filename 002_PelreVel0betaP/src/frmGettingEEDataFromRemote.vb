@@ -124,7 +124,7 @@ Public Class frmGettingEEDataFromRemote
                         m_RXComPortNumber = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         m_RXComPortNumber -= 1                   'Got some, so try the next lower number.
-                        If (m_RXComPortNumber < 0) Then m_RXComPortNumber = My.Computer.Ports.SerialPortNames.Count - 1
+                        If (m_RXComPortNumber < 0) OrElse (m_RXComPortNumber >= My.Computer.Ports.SerialPortNames.Count) Then m_RXComPortNumber = My.Computer.Ports.SerialPortNames.Count - 1
                     End If
                     m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
                 End If
