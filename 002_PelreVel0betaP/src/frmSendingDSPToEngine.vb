@@ -1374,6 +1374,7 @@ Public Class frmSendingDSPToEngine
                     m_EngineSerialPortAccess.m_comPort.Write(m_MTHDSPCodeFileAccess.m_byteCharArray, fileStartingAddress, BLOCK_SIZE)
                 Catch ex As Exception
                     ErrorBox(ex.Message)
+                    Exit Select
                 End Try
 
 
@@ -1429,7 +1430,7 @@ Public Class frmSendingDSPToEngine
                         Retry = Retry - 1
 
                         'If max number of attempts at 512 byets reached, show the error message
-                        If Retry = 0 Then
+                        If Retry <= 0 Then
 
                             'Show the error message
                             ErrorBox(m_errorMsg)
@@ -1494,7 +1495,7 @@ Public Class frmSendingDSPToEngine
                         ' check. They restart at the erase step without slowing the tick rate.
                         Retry = Retry - 1
                         'If max number of attempts at 512 byets reached, show the error message
-                        If Retry = 0 Then
+                        If Retry <= 0 Then
                             'Show the error message
                             ErrorBox(m_errorMsg)
                         Else
