@@ -44,9 +44,12 @@ Public Class frmSendingEEDataToRemote  'Sending EEData to Remote
         ' When the state machine has already reached CANCEL_STATE, the form closes without asking.
         ' Any other close asks for confirmation first.
         If m_PresentState <> STATE_MACHINE.CANCEL_STATE Then
+            Dim timerWasRunning As Boolean = tmrStateMachine.Enabled
+            tmrStateMachine.Enabled = False
             Dim rtn As MsgBoxResult = MsgBox("Are you sure you want to stop" & ControlChars.CrLf & "Sending then EE Data to the Remote?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, MsgBoxStyle))
             If rtn = MsgBoxResult.No Then
                 e.Cancel = True
+                tmrStateMachine.Enabled = timerWasRunning
                 Exit Sub
             End If
         End If
