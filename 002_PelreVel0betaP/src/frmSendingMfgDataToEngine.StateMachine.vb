@@ -72,7 +72,7 @@ Partial Public Class frmSendingMfgDataToEngine
                         Comport_index = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         Comport_index = Comport_index - 1
-                        If Comport_index < 0 Then
+                        If Comport_index < 0 OrElse Comport_index >= My.Computer.Ports.SerialPortNames.Count Then
                             Comport_index = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
@@ -841,11 +841,11 @@ Partial Public Class frmSendingMfgDataToEngine
                 Me.Update()
                 lblPowerWarning.Visible = False
 
-                ' The state is advanced before the call, so the log append is tried only once. The
-                ' run reaches COMPLETE_STATE whether or not it throws.
-                m_PresentState = STATE_MACHINE.COMPLETE_STATE
+                ' The state is advanced only after the call succeeds, so a failed log append is
+                ' retried like the other states.
                 Try
                     WriteMfgData()
+                    m_PresentState = STATE_MACHINE.COMPLETE_STATE
 
                 Catch ex As Exception
                     m_errorMsg = m_errorMsg + vbCrLf + "Retry count of : " + m_stateRetryCount.ToString + vbCrLf + ex.Message
