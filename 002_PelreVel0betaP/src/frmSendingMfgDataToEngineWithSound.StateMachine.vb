@@ -1051,6 +1051,8 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                     ' with the normal EIS fields instead of stopping.
                     If m_stateRetryCount <= 0 Then
                         'If boiler EIS isn't present, ignore the error condition and move on
+                        m_errorMsg = ""
+                        m_stateRetryCount = RETRY_COUNT
                         m_PresentState = STATE_MACHINE.READ_EIS_FIELD_STATE
                     End If
 
@@ -1415,7 +1417,9 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
 
                 Catch ex As Exception
+                    m_errorMsg = m_errorMsg & vbNewLine & ex.Message
                     ErrorBox(m_errorMsg, True)
+                    Exit Select
                 End Try
 
                 'Increase the address by the number of bytes writen out
@@ -1468,6 +1472,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
 
                     Me.UseWaitCursor = False
 
+                    m_errorMsg = m_errorMsg & vbNewLine & "Retry count of : " & m_stateRetryCount.ToString & vbNewLine & ex.Message
                     m_stateRetryCount = m_stateRetryCount - 1
 
                     If m_stateRetryCount <= 0 Then
@@ -1553,7 +1558,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                             ErrorBox(m_errorMsg, True)
                         Else
                             'Reset progress bars to begin of sector
-                            pbSendData.Value = 0
+                            pbSendData.Value = pbSendData.Minimum
                             pbSendDataTotal.Value = (pbSendDataTotal.Maximum / 2) - 1
 
                             'Move to the erase sector state next.
