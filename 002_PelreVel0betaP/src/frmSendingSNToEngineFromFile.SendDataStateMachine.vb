@@ -770,12 +770,11 @@ Partial Public Class frmSendingSNToEngineFromFile
                 Me.Update()
 
                 lblPowerWarning.Visible = False
-                ' The next state is set before logging, so a failed log write still moves on to
-                ' COMPLETE_STATE. With the retry count just reset to 3, one failure adds to
-                ' m_errorMsg but does not show ErrorBox.
-                m_PresentState = STATE_MACHINE.COMPLETE_STATE
+                ' The next state is set only after logging succeeds, so a failed log write is
+                ' retried on the next tick. The third failure shows ErrorBox.
                 Try
                     WriteMfgData()
+                    m_PresentState = STATE_MACHINE.COMPLETE_STATE
                 Catch ex As Exception
                     m_errorMsg &= vbCrLf & "Retry count of : " & m_stateRetryCount.ToString & vbCrLf & ex.Message
                     m_stateRetryCount -= 1
