@@ -142,8 +142,6 @@ Public Class mdiLoaderParent
         Dim SComport As Integer = 10
         DilimiterChar = ","
 
-        Dim p As New Process
-
         ' The old result file is deleted first, so a batch that writes nothing cannot leave stale
         ' output to be read below.
         If My.Computer.FileSystem.FileExists(TIU_DEFAULT) Then
@@ -156,9 +154,10 @@ Public Class mdiLoaderParent
             ' CreateNoWindow only takes effect when UseShellExecute is False.
             psi.UseShellExecute = False
             psi.CreateNoWindow = True
-            Dim proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
-            ' This blocks the UI thread until the batch ends.
-            proc.WaitForExit()
+            Using proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
+                ' This blocks the UI thread until the batch ends.
+                proc.WaitForExit()
+            End Using
         Catch ex As Exception
             MsgBox("TIU Update Check could not complete " + ex.Message + vbNewLine)
             Return 0
@@ -180,8 +179,9 @@ Public Class mdiLoaderParent
                 Dim psi As New System.Diagnostics.ProcessStartInfo("cmd.exe", "/c c:\WINDOWS\melmeza_exes\TIUUpdate.bat")
                 psi.UseShellExecute = False
                 psi.CreateNoWindow = True
-                Dim proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
-                proc.WaitForExit()
+                Using proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
+                    proc.WaitForExit()
+                End Using
             End If
 
         Catch ex As Exception
@@ -209,8 +209,8 @@ Public Class mdiLoaderParent
             End Using
 
         Catch ex1 As Exception
-            ' The caller in Load has no handler, so a missing or unreadable archive surfaces as an
-            ' unhandled exception during form load.
+            ' The caller in Load catches this, so a missing or unreadable archive is shown as a
+            ' message and form load continues.
             Throw New ApplicationException("Application Error #1 - unzip()" & vbNewLine & ex1.Message)
         End Try
 
@@ -233,7 +233,11 @@ Public Class mdiLoaderParent
         ' install is not rewritten at each start.
         If My.Computer.FileSystem.FileExists("C:\WINDOWS\melmeza_exes\FT_Prog-CmdLine.exe") Then
         Else
-            UnzipFile("C:\WINDOWS\melmeza_exes\", "C:\WINDOWS\melmeza_exes\FT_Prog-CmdLine.zip")
+            Try
+                UnzipFile("C:\WINDOWS\melmeza_exes\", "C:\WINDOWS\melmeza_exes\FT_Prog-CmdLine.zip")
+            Catch ex As Exception
+                MsgBox(ex.Message)
+            End Try
         End If
 
         ' The dealer and production menus and strips appear only when the matching setting is on.
