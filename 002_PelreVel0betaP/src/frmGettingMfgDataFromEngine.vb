@@ -105,7 +105,7 @@ Public Class frmGettingMfgDataFromEngine
                         m_PresentState = STATE_MACHINE.CANCEL_STATE
                     Else
                         access_port -= 1
-                        If access_port < 0 Then access_port = My.Computer.Ports.SerialPortNames.Count - 1
+                        If access_port < 0 OrElse access_port >= My.Computer.Ports.SerialPortNames.Count Then access_port = My.Computer.Ports.SerialPortNames.Count - 1
                         m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
                     End If
 

@@ -169,7 +169,7 @@ Public Class frmGettingSoundFromEngine
                         comPortNum = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         comPortNum = comPortNum - 1
-                        If (comPortNum < 0) Then
+                        If (comPortNum < 0) OrElse (comPortNum >= My.Computer.Ports.SerialPortNames.Count) Then
                             comPortNum = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If

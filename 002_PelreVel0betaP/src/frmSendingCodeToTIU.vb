@@ -151,7 +151,7 @@ Public Class frmSendingCodeToTIU
                 End If
                 ' Ports are tried from the last one down, wrapping around.
                 lastPortIndex -= 1
-                If lastPortIndex < 0 Then lastPortIndex = My.Computer.Ports.SerialPortNames.Count - 1
+                If lastPortIndex < 0 OrElse lastPortIndex >= My.Computer.Ports.SerialPortNames.Count Then lastPortIndex = My.Computer.Ports.SerialPortNames.Count - 1
                 m_PresentState = STATE_MACHINE.OPEN_PORT_STATE
 
             Case STATE_MACHINE.OPEN_PORT_STATE

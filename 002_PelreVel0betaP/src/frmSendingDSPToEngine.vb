@@ -405,7 +405,7 @@ Public Class frmSendingDSPToEngine
                         'Work through the list of serial ports backwards from the last to the first.
                         iCounter = iCounter - 1
                         'Check to see if we are at the bottom of the list and reset back to the top of the list
-                        If iCounter < 0 Then
+                        If iCounter < 0 OrElse iCounter >= My.Computer.Ports.SerialPortNames.Count Then
                             iCounter = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If

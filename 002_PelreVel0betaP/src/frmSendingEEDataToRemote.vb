@@ -142,7 +142,7 @@ Public Class frmSendingEEDataToRemote  'Sending EEData to Remote
                     lastPortIndex = My.Computer.Ports.SerialPortNames.Count - 1
                 Else
                     lastPortIndex = lastPortIndex - 1
-                    If lastPortIndex < 0 Then
+                    If lastPortIndex < 0 OrElse lastPortIndex >= My.Computer.Ports.SerialPortNames.Count Then
                         lastPortIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     End If
                 End If

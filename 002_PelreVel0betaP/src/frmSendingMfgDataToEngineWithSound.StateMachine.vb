@@ -189,7 +189,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         autoComPortIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     Else        'Otherwise, step thru each of the ports
                         autoComPortIndex = autoComPortIndex - 1
-                        If autoComPortIndex < 0 Then  'Prepare to go to the next port
+                        If autoComPortIndex < 0 OrElse autoComPortIndex >= My.Computer.Ports.SerialPortNames.Count Then  'Prepare to go to the next port
                             autoComPortIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If

@@ -70,7 +70,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                         ' ports the indices run 2, 1, 0, 2, 1 and so on, one step each time a
                         ' failure sends the machine back here.
                         access_port = access_port - 1
-                        If access_port < 0 Then
+                        If access_port < 0 OrElse access_port >= My.Computer.Ports.SerialPortNames.Count Then
                             access_port = My.Computer.Ports.SerialPortNames.Count - 1 ' array is zero based so count minus 1
                         End If
                     End If

@@ -71,7 +71,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                         comPortIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         comPortIndex -= 1
-                        If comPortIndex < 0 Then
+                        If comPortIndex < 0 OrElse comPortIndex >= My.Computer.Ports.SerialPortNames.Count Then
                             comPortIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If

@@ -154,7 +154,7 @@ Public Class frmSendingSoundToEngine
                         portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                     Else
                         portIndex = portIndex - 1
-                        If portIndex < 0 Then
+                        If portIndex < 0 OrElse portIndex >= My.Computer.Ports.SerialPortNames.Count Then
                             portIndex = My.Computer.Ports.SerialPortNames.Count - 1
                         End If
                     End If
