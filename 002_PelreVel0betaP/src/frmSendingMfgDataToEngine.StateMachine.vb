@@ -632,6 +632,7 @@ Partial Public Class frmSendingMfgDataToEngine
                     ' A failed packet write goes straight to ErrorBox and does not use the retry
                     ' counts.
                     ErrorBox(ex.Message, True)
+                    Exit Select
                 End Try
 
                 pbSendData.Value += 256

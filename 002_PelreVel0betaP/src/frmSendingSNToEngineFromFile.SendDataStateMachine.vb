@@ -645,6 +645,7 @@ Partial Public Class frmSendingSNToEngineFromFile
                     m_EngineSerialPortAccess.m_comPort.Write(m_EngineSerialPortAccess.m_byteCharArray, curLocation, BLOCK_SIZE)
                 Catch ex As Exception
                     ErrorBox(ex.Message, True)
+                    Exit Select
                 End Try
                 pbSendData.Value += 256
                 pbSendDataTotal.Value += 256

@@ -1002,6 +1002,7 @@ Public Class frmSendingSoundToEngine
                     m_EngineSerialPortAccess.m_comPort.Write(m_MELMEZASoundFileAccess.m_dataCharSet, writeAddress, BLOCK_SIZE)
                 Catch ex As Exception
                     ErrorBox(ex.Message, True)
+                    Exit Select
                 End Try
 
                 writeAddress = writeAddress + BLOCK_SIZE
