@@ -1483,7 +1483,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         ' same retryLevel, so failures in both states share that budget.
                         retryLevel = retryLevel - 1     'Retry level starts at 3 (tries full send speed, then normal speed, then slowest speed, and finally gives up)
 
-                        If retryLevel = 0 Then         'Error condition (highest retry level)
+                        If retryLevel <= 0 Then         'Error condition (highest retry level)
                             ErrorBox(m_errorMsg, True)
                         Else
                             'Give slower retrys of sending commands (Command sending problems may occur from the odd speed)
@@ -1554,7 +1554,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                         ' then erased and written again from ERASE_SECTOR_STATE.
                         retryLevel = retryLevel - 1     'Retry level starts at 3 (tries full send speed, then normal speed, then slowest speed, and finally gives up)
 
-                        If retryLevel = 0 Then         'Error condition (highest retry level)
+                        If retryLevel <= 0 Then         'Error condition (highest retry level)
                             ErrorBox(m_errorMsg, True)
                         Else
                             'Reset progress bars to begin of sector
