@@ -1923,13 +1923,11 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()            'Forces status to update for the user
                 lblPowerWarning.Visible = False
-                ' The state is set before WriteMfgData, so the next tick always goes on to
-                ' COMPLETE_STATE. A failure is recorded in m_errorMsg, but the log write is not
-                ' repeated.
-                m_PresentState = STATE_MACHINE.COMPLETE_STATE   'Move to the complete state (regardles of not having a dealer version).
-
+                ' The state is advanced only after WriteMfgData succeeds, so a failed log write
+                ' is retried like the other states.
                 Try
                     WriteMfgData()     'Place the new data in the log file.
+                    m_PresentState = STATE_MACHINE.COMPLETE_STATE   'Move to the complete state (regardles of not having a dealer version).
 
                 Catch ex As Exception
 
