@@ -50,9 +50,12 @@ Public Class frmGettingEEDataFromRemote
         ' also appears if the form is closed before START is pressed.
         If (m_PresentState <> STATE_MACHINE.CANCEL_STATE) Then
 
+            Dim timerWasRunning As Boolean = tmrStateMachine.Enabled
+            tmrStateMachine.Enabled = False
             If MsgBox("Are you sure you want to stop" & vbCrLf & "Getting the EE Data from the Remote?", vbQuestion + vbYesNo + vbDefaultButton2) = vbNo Then
                 'Cancel closing of form.
                 e.Cancel = True
+                tmrStateMachine.Enabled = timerWasRunning
                 Exit Sub
             End If
         End If

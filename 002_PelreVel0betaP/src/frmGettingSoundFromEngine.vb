@@ -85,8 +85,11 @@ Public Class frmGettingSoundFromEngine
     Private Sub frmGettingSoundFromEngine_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         'Only add confirmation is we are actively programming a DCS
         If (m_PresentState <> STATE_MACHINE.CANCEL_STATE) Then
+            Dim timerWasRunning As Boolean = tmrStateMachine.Enabled
+            tmrStateMachine.Enabled = False
             If (MsgBox("Are you sure you want to stop" & vbCrLf & "Getting the Sound File from the Engine?", vbQuestion + vbYesNo + vbDefaultButton2) = MsgBoxResult.No) Then
                 e.Cancel = True
+                tmrStateMachine.Enabled = timerWasRunning
                 Exit Sub
             End If
         End If

@@ -56,8 +56,11 @@ Public Class frmSendingCodeToTIU
 
     Private Sub frmSendingCodeToTIU_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If m_PresentState <> STATE_MACHINE.CANCEL_STATE Then
+            Dim timerWasRunning As Boolean = tmrStateMachine.Enabled
+            tmrStateMachine.Enabled = False
             If MsgBox("Are you sure you want to stop" & vbCrLf & lblTitle.Text & "?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then
                 e.Cancel = True
+                tmrStateMachine.Enabled = timerWasRunning
                 Exit Sub
             End If
         End If

@@ -69,12 +69,15 @@ Public Class frmSendingDSPToEngine
 
         'Check to see if it is O.K. to close the form
         If m_PresentState <> STATE_MACHINE.CANCEL_STATE Then
+            Dim timerWasRunning As Boolean = tmrStateMachine.Enabled
+            tmrStateMachine.Enabled = False
             'Not in cancel state, ask the person if the really want to close the form
             iButtonNum = MsgBox("Are you sure you want to stop" & vbCrLf & "Sending the " & m_CodeType & " Code to the Engine?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2)
             'Check to see if the person wants to close the form
             If iButtonNum = vbNo Then
                 'No they do not want to close the form yet
                 e.Cancel = True
+                tmrStateMachine.Enabled = timerWasRunning
                 ' Leaving here keeps the form and the port as they are, so the load carries on
                 ' after the prompt.
                 Exit Sub

@@ -13,12 +13,15 @@ Partial Public Class frmSendingMfgDataToEngine
         '********************************************************************
         If m_PresentState <> STATE_MACHINE.CANCEL_STATE Then
 
+            Dim timerWasRunning As Boolean = tmrStateMachine.Enabled
+            tmrStateMachine.Enabled = False
             ' DefaultButton2 makes No the default, so pressing Enter keeps sending. No prompt is
             ' shown once the state is CANCEL_STATE.
             If MsgBox("Are you sure you want to stop" + vbCrLf + "Sending the Serial Number Data to the Engine?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then
                 ' Cancelling the close keeps the form open. Exit Sub leaves the port open and the
                 ' main window's choices disabled.
                 e.Cancel = True
+                tmrStateMachine.Enabled = timerWasRunning
                 Exit Sub
             End If
         End If

@@ -19,6 +19,8 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
     Private Sub frmSendingMfgDataToEngine_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' A cancelled session closes without asking; every other state needs confirmation.
         If (m_PresentState <> STATE_MACHINE.CANCEL_STATE) Then
+            Dim timerWasRunning As Boolean = tmrStateMachine.Enabled
+            tmrStateMachine.Enabled = False
             ' No is the default button, so pressing Enter keeps the dialog open and sending
             ' continues.
             If (MsgBoxResult.No = MsgBox("Are you sure you want to stop" & vbCrLf _
@@ -27,6 +29,7 @@ Partial Public Class frmSendingMfgDataToEngineWithSound
                 ' Cancelling the close also skips closing the port and re-enabling the main
                 ' window, so both stay as they were while the dialog remains open.
                 e.Cancel = True
+                tmrStateMachine.Enabled = timerWasRunning
                 Exit Sub
             End If
         End If

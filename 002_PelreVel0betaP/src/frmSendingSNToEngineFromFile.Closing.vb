@@ -20,12 +20,18 @@ Partial Public Class frmSendingSNToEngineFromFile
         If m_PresentState <> STATE_MACHINE.CANCEL_STATE Then
 
             If btnCancel.Visible = True Then
+                Dim sendWasRunning As Boolean = tmrSendDataStateMachine.Enabled
+                Dim readBackWasRunning As Boolean = tmrReadBackStateMachine.Enabled
+                tmrSendDataStateMachine.Enabled = False
+                tmrReadBackStateMachine.Enabled = False
                 ' The default button is No, so pressing Enter keeps the transfer going and the
                 ' form open.
                 If MsgBox("Are you sure you want to stop" & vbCrLf _
                      & "Sending the Serial Number Data to the Engine from a File?", vbYesNo + vbQuestion + vbDefaultButton2) = vbNo Then
                     ' Returning here leaves the port open and the main window's choices disabled.
                     e.Cancel = True
+                    tmrSendDataStateMachine.Enabled = sendWasRunning
+                    tmrReadBackStateMachine.Enabled = readBackWasRunning
                     Exit Sub
                 End If
             End If

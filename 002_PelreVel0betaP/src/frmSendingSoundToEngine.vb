@@ -37,10 +37,13 @@ Public Class frmSendingSoundToEngine
         ' Every internal stop goes through CANCEL_STATE, so only a close started by the user asks
         ' for confirmation. Answering No leaves the state and the timer as they were.
         If m_PresentState <> STATE_MACHINE.CANCEL_STATE Then
+            Dim timerWasRunning As Boolean = tmrStateMachine.Enabled
+            tmrStateMachine.Enabled = False
             If MsgBox("Are you sure you want to stop" _
                       & vbCrLf & "Sending the Sound File to the Engine?", _
                       MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then
                 e.Cancel = True
+                tmrStateMachine.Enabled = timerWasRunning
                 Exit Sub
             End If
         End If
