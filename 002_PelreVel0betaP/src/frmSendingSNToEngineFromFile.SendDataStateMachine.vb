@@ -24,7 +24,7 @@ Partial Public Class frmSendingSNToEngineFromFile
         Static sectorNumber As Integer = 0
         Static readLocation As Integer = 0
         Static readLastLocation As Integer = 0
-        Static dummy As Integer = 0
+        Static dotCount As Integer = 0
 
         ' Both timers stay off while a step runs, so blocking serial calls or a MsgBox cannot let
         ' another tick start a second step. The send timer is turned back on only at the end of
@@ -53,7 +53,7 @@ Partial Public Class frmSendingSNToEngineFromFile
 
                 ' Counts TIU search attempts for the dotted status text and the "hard time
                 ' finding" warning.
-                dummy = 0
+                dotCount = 0
                 m_PresentState = STATE_MACHINE.GET_PORTS_STATE
 
 
@@ -116,14 +116,14 @@ Partial Public Class frmSendingSNToEngineFromFile
 
             Case STATE_MACHINE.SEARCH_FOR_TIU_STATE
                 Dim tiuResponse As String
-                ' " ".PadRight(dummy, ".") gives a leading space followed by dots. The dots grow
+                ' " ".PadRight(dotCount, ".") gives a leading space followed by dots. The dots grow
                 ' by one per attempt, for example 4 gives " ...".
-                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(dummy, "."c)
-                dummy += 1
+                lblStatus.Text = "Searching for TIU on " & m_EngineSerialPortAccess.m_comPort.PortName & " ".PadRight(dotCount, "."c)
+                dotCount += 1
                 ' After 50 search ticks the user is warned once, and the count starts over.
-                If dummy > 50 Then
+                If dotCount > 50 Then
                     MsgBox("WARNING: The program is having a hard time finding a TIU connected." & vbCrLf & "Confirm that all the connections are correct and cycle power on the TIU.", MsgBoxStyle.Exclamation)
-                    dummy = 0
+                    dotCount = 0
                 End If
                 clbStatus.Items.Insert(0, lblStatus.Text)
                 Me.Update()
