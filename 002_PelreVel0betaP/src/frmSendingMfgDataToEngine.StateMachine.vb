@@ -7,7 +7,7 @@ Partial Public Class frmSendingMfgDataToEngine
         ' Static locals keep their values from one tick to the next, since each tick runs only one
         ' state.
         Static Dim_byteCharArray_index As Integer = 0
-        Static Dim_byteCharArray_prior_index As Integer = 0
+        Static Dim_byteCharArray_end_index As Integer = 0
         ' -1 means no port has been tried yet. GET_PORTS_STATE then walks the names from the last
         ' one down and wraps around, so with three ports the order is 2, 1, 0, 2, and so on. The
         ' value is kept through PREP_FOR_GET_PORTS_STATE, so a restart continues from the last
@@ -44,7 +44,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 ' The write indices start at 0 for each run, including a restart after a low
                 ' quality reading.
                 Dim_byteCharArray_index = 0
-                Dim_byteCharArray_prior_index = 0
+                Dim_byteCharArray_end_index = 0
                 m_engineAddress = Nothing
                 lblEngineAddress.Text = "??"
                 lblEngineMemory.Text = "??"
@@ -600,11 +600,11 @@ Partial Public Class frmSendingMfgDataToEngine
                 Me.Update()
                 Try
                     ' WRITE_SECTOR_DATA_STATE streams from Dim_byteCharArray_index until it
-                    ' reaches Dim_byteCharArray_prior_index. These two values must mark the start
+                    ' reaches Dim_byteCharArray_end_index. These two values must mark the start
                     ' and end of the data to send by the time this state succeeds. In this method
                     ' they are set to 0 only in PREP_FOR_GET_PORTS_STATE.
                     Dim LResult As String = m_EngineSerialPortAccess.SendWriteSectorCommand(PresentSector, m_EngineSerialPortAccess.m_byteCharArray, _
-                                                                             Dim_byteCharArray_index, Dim_byteCharArray_prior_index, True)
+                                                                             Dim_byteCharArray_index, Dim_byteCharArray_end_index, True)
                     ' A result other than "Success" that throws no exception does not count down
                     ' m_stateRetryCount.
                     If LResult = "Success" Then
@@ -640,7 +640,7 @@ Partial Public Class frmSendingMfgDataToEngine
                 lblProgress.Text = Convert.ToString(CInt((((pbSendDataTotal.Value - pbSendDataTotal.Minimum) / (pbSendDataTotal.Maximum - pbSendDataTotal.Minimum)) * 100))) + "% Complete"
 
                 Dim_byteCharArray_index += BLOCK_SIZE
-                If Dim_byteCharArray_index >= Dim_byteCharArray_prior_index Then
+                If Dim_byteCharArray_index >= Dim_byteCharArray_end_index Then
                     m_errorMsg = ""
                     m_stateRetryCount = RETRY_COUNT
                     m_PresentState = STATE_MACHINE.CHECK_WRITE_SECTOR_RESPONSE_STATE
