@@ -197,10 +197,10 @@ Partial Public Class frmSendingMfgDataToEngine
             Dim ascii As Byte
             ' PadLeft never cuts longer text, so any field over 32 characters shifts every later
             ' field to a different offset.
-            Dim mfgData As String = txtEngineCabNumber.Text.PadLeft(32, CType(" ", Char))
-            mfgData &= txtEngineRoadName.Text.PadLeft(32, CType(" ", Char))
-            mfgData &= txtEngineName.Text.PadLeft(32, CType(" ", Char))
-            Dim serialNum As String = My.Settings.DealerNumber.PadLeft(6, CType(" ", Char))
+            Dim mfgData As String = txtEngineCabNumber.Text.PadLeft(32, " "c)
+            mfgData &= txtEngineRoadName.Text.PadLeft(32, " "c)
+            mfgData &= txtEngineName.Text.PadLeft(32, " "c)
+            Dim serialNum As String = My.Settings.DealerNumber.PadLeft(6, " "c)
             ' Mid takes the last two digits of the four-digit year, giving the yy part of a yymmdd
             ' stamp.
             serialNum &= Mid(Now.Year.ToString, 3, 2).PadLeft(2, "0")
@@ -214,20 +214,20 @@ Partial Public Class frmSendingMfgDataToEngine
             ' Field order is fixed: cab, road name, engine name, serial, six-character date, DSP
             ' file, PCB revision, sound file, customer. With no field over its width that is 262
             ' characters, or 524 slots.
-            mfgData &= serialNum.PadLeft(32, CType(" ", Char))
-            mfgData &= Mid(Now.Year.ToString, 3, 2).PadLeft(2, CType("0", Char))
-            mfgData &= Now.Month.ToString.PadLeft(2, CType("0", Char))
-            mfgData &= Now.Day.ToString.PadLeft(2, CType("0", Char))
-            mfgData &= txtDSPFilename.Text.PadLeft(32, CType(" ", Char))
-            mfgData &= txtPCBRevData.Text.PadLeft(32, CType(" ", Char))
-            mfgData &= txtSoundFilename.Text.PadLeft(32, CType(" ", Char))
+            mfgData &= serialNum.PadLeft(32, " "c)
+            mfgData &= Mid(Now.Year.ToString, 3, 2).PadLeft(2, "0"c)
+            mfgData &= Now.Month.ToString.PadLeft(2, "0"c)
+            mfgData &= Now.Day.ToString.PadLeft(2, "0"c)
+            mfgData &= txtDSPFilename.Text.PadLeft(32, " "c)
+            mfgData &= txtPCBRevData.Text.PadLeft(32, " "c)
+            mfgData &= txtSoundFilename.Text.PadLeft(32, " "c)
 
             serialNum = txtMELMEZAProductNumber.Text.PadLeft(7, "0")
             serialNum &= txtPhoneNumber.Text.PadLeft(10, "0")
             ' Product (7) plus phone (10) plus 15 name characters make exactly 32, so the PadLeft
             ' below only adds spaces when the phone or product text is short.
-            serialNum &= txtCustomerName.Text.Trim.PadRight(32, CType(" ", Char)).Substring(0, 15)
-            mfgData &= serialNum.PadLeft(32, CType(" ", Char))
+            serialNum &= txtCustomerName.Text.Trim.PadRight(32, " "c).Substring(0, 15)
+            mfgData &= serialNum.PadLeft(32, " "c)
 
             Dim newData(20000) As Byte
             Dim hex_Value_Leading As String = Nothing
