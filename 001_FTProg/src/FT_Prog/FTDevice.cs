@@ -235,12 +235,11 @@ namespace FT_Prog
         /// </summary>
         /// <param name="d2xx"></param>
         /// <param name="locID"></param>
-        public FTDevice(FTD2XX_NET.FTDI d2xx, byte locID)
+        /// <param name="eeType">the EEPROM word probed for the type code</param>
+        public FTDevice(FTD2XX_NET.FTDI d2xx, uint locID, byte eeType)
         {
             this.XML_Parse = null;
-            // locID is passed both as the location and as the EEPROM word probed for the type
-            // code.
-            NewFTDevice(d2xx, locID, locID);
+            NewFTDevice(d2xx, locID, eeType);
         }
 
         public void NewFTDevice(FTD2XX_NET.FTDI d2xx, uint locID, byte eeType)
