@@ -139,7 +139,7 @@ namespace FT_Prog.Tests
         }
 
         [Fact]
-        public void Prompt_runs_typed_commands_until_exit()
+        public void Prompt_runs_typed_commands_until_exit_or_the_end_of_input()
         {
             using (SimFolder sim = SimFolder.ThreeChips())
             {
@@ -148,12 +148,17 @@ namespace FT_Prog.Tests
                     UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true
                 };
                 psi.EnvironmentVariables["FTD2XX_SIM_DIR"] = sim.Dir;
+                foreach (string input in new[] { "scan\n\nbogus\nexit\n", "scan\n\nbogus\n" })
                 using (Process p = Process.Start(psi))
                 {
-                    p.StandardInput.Write("scan\n\nbogus\nexit\n");
+                    p.StandardInput.Write(input);
                     p.StandardInput.Close();
-                    string output = p.StandardOutput.ReadToEnd();
-                    Assert.True(p.WaitForExit(60000));
+                    var read = p.StandardOutput.ReadToEndAsync();
+                    bool exited = p.WaitForExit(30000);
+                    if (!exited)
+                        p.Kill();
+                    Assert.True(exited);
+                    string output = read.Result;
                     Assert.Equal(0, p.ExitCode);
                     Assert.StartsWith("FT:>Scanning for devices...", output);
                     Assert.Contains("Device 2: FT4232H", output);

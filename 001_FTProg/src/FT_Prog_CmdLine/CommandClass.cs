@@ -168,8 +168,7 @@ namespace FT_Prog_CmdLine
                 argumentsEaten = 0;
                 Console.Write("FT:>");
                 string command = Console.ReadLine();
-                // ReadLine returns null at end of input; that line is skipped and the prompt shows
-                // again.
+                // ReadLine returns null at end of input, which ends the session as EXIT does.
                 if (command != null)
                 {
                     seperateCommand(command, ref arguments);
@@ -178,6 +177,8 @@ namespace FT_Prog_CmdLine
                     if (arguments[0] != null)
                         selectCommand(arguments[0], arguments);
                 }
+                else
+                    return SUCCESS;
 
             }
         }
