@@ -195,7 +195,7 @@ namespace FT_Prog.Tests
                 Assert.Contains("Missing a template file in the command", output);
 
                 string t = sim.Template(new FT4232H(), "Quad");
-                Assert.Equal(commandClass.SUCCESS, SimFolder.Run(out output, "scan", "prog", "1", t));
+                Assert.Equal(commandClass.DEVICE_MISMATCH, SimFolder.Run(out output, "scan", "prog", "1", t));
                 Assert.Contains("Failed to program Device 1!", output);
                 Assert.All(sim.Words("b"), w => Assert.Equal(0xFFFF, w));
 

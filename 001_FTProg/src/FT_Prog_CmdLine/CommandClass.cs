@@ -440,6 +440,7 @@ namespace FT_Prog_CmdLine
         int programArgumentsLoop(FTDevice ft_template, string[] arguments, Boolean enumerate)
         {
             bool successflag = false;
+            int status = SUCCESS;
 
             string s = arguments[argumentsEaten];
             string[] subStr = s.Split(',');
@@ -470,10 +471,11 @@ namespace FT_Prog_CmdLine
                         Console.ForegroundColor = ConsoleColor.Red;
                         Console.WriteLine("Failed to program Device " + deviceNumber + "!");
                         Console.ForegroundColor = tempColor;
+                        status = DEVICE_MISMATCH;
                         continue;
                     }
-                    // When the template cannot be applied, the device is skipped silently and the
-                    // loop goes on.
+                    // When the template cannot be applied, the device is reported and skipped, and
+                    // the loop goes on.
                     if (devices[deviceNumber].ApplyTemplate(ft_template))
                     {
                         // An empty serial number in the applied template gets a generated one
@@ -502,6 +504,14 @@ namespace FT_Prog_CmdLine
                             return PROGRAMMING_FAILED;
                         }
                     }
+                    else
+                    {
+                        ConsoleColor tempColor = Console.ForegroundColor;
+                        Console.ForegroundColor = ConsoleColor.Red;
+                        Console.WriteLine("Failed to program Device " + deviceNumber + "!");
+                        Console.ForegroundColor = tempColor;
+                        status = TEMPLATE_INVALID;
+                    }
                 }
                 else
                 {
@@ -514,7 +524,7 @@ namespace FT_Prog_CmdLine
             }
             if (successflag)
                 Console.WriteLine("Finished\n");
-            return SUCCESS;
+            return status;
         }
 
         /// <summary>
