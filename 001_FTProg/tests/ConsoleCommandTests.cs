@@ -116,6 +116,10 @@ namespace FT_Prog.Tests
                 Assert.Equal(0x50 * 2, image.Length);
                 Assert.Equal(0x0403, BitConverter.ToUInt16(image, 2));
                 Assert.Equal((ushort)'W', BitConverter.ToUInt16(image, 2 * 18));
+
+                Assert.Equal(commandClass.UNKNOWN_ERROR, SimFolder.Run(out output, "pars", Path.Combine(sim.Dir, "none.xml"), bin));
+                Assert.Equal(commandClass.FILE_ERROR, SimFolder.Run(out output, "pars", t, Path.Combine(sim.Dir, "no", "out.bin")));
+                Assert.Contains("Operation failed", output);
             }
         }
 

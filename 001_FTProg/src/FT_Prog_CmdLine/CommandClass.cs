@@ -291,7 +291,7 @@ namespace FT_Prog_CmdLine
                         // ParseCmdHandler moves the cursor itself, including past "pars" when too
                         // few arguments follow.
                         case "pars":
-                            ParseCmdHandler(arguments);
+                            status = ParseCmdHandler(arguments);
                             break;
 
                         // An unknown token is skipped so the rest of the line still runs, but the
@@ -864,25 +864,24 @@ namespace FT_Prog_CmdLine
         }
         #endregion
 
-        private void ParseCmdHandler(String[] arguments)
+        private int ParseCmdHandler(String[] arguments)
         {
             this.argumentsEaten++;
             string inputXmlFilePath, outputEepromFilePath;
             int numArgs = arguments.Length;
             if ((numArgs - this.argumentsEaten) < 2)
             {
-                return;
+                return INVALID_PARAMETER;
             }
 
             inputXmlFilePath = arguments[this.argumentsEaten++];
             outputEepromFilePath = arguments[this.argumentsEaten++];
-            ParseXmlFile(inputXmlFilePath, outputEepromFilePath);
+            return ParseXmlFile(inputXmlFilePath, outputEepromFilePath);
         }
 
         /// <summary>
-        /// Converts an XML template into a binary EEPROM image without touching any device. The
-        /// integer result is not used by ParseCmdHandler, and a failed save still returns SUCCESS
-        /// after printing its message.
+        /// Converts an XML template into a binary EEPROM image without touching any device. A
+        /// failed save returns FILE_ERROR after printing its message.
         /// </summary>
         private int ParseXmlFile(string inputPath, string outputPath)
         {
@@ -902,7 +901,10 @@ namespace FT_Prog_CmdLine
             if (FileWriter.SaveBinary(eepromData, outputPath, false))
                 Console.WriteLine("Complete");
             else
+            {
                 Console.WriteLine("Operation failed");
+                return FILE_ERROR;
+            }
             return SUCCESS;
         }
 
