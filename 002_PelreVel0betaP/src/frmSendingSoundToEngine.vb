@@ -592,7 +592,7 @@ Public Class frmSendingSoundToEngine
                     lblEngineMemory.Text = m_EngineSerialPortAccess.m_engineMemorySize
                     lblEngineType.Text = m_EngineSerialPortAccess.m_engineType
 
-                    If m_MELMEZASoundFileAccess.m_fileMemorySize > m_EngineSerialPortAccess.m_engineMemorySize Then
+                    If Val(m_MELMEZASoundFileAccess.m_fileMemorySize) > Val(m_EngineSerialPortAccess.m_engineMemorySize) Then
                         MsgBox("Critical Error. Unable to continue." _
                                 & vbCrLf & vbCrLf _
                                 & "The selected Sound File size (" & m_MELMEZASoundFileAccess.m_fileMemorySize & ") is not compatable " _
