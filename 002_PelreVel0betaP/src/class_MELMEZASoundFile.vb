@@ -192,10 +192,11 @@ Public Class class_MELMEZASoundFile
                 If m_5V_O Then
                     isCompatible = False
 
-                ' Otherwise, if the file fits in the PS3 board's memory, mark it as a PS3 file
-                ElseIf (m_fileMemorySize = "4 MB") Or _
+                ' Otherwise, if the file is one of those and fits in the PS3 board's memory, mark it
+                ' as a PS3 file
+                ElseIf isCompatible And ((m_fileMemorySize = "4 MB") Or _
                    (m_fileMemorySize = "2 MB") Or _
-                   (m_fileMemorySize = "1 MB") Then
+                   (m_fileMemorySize = "1 MB")) Then
 
                     isCompatible = True
 

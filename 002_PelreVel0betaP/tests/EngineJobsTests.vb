@@ -120,9 +120,9 @@ Public Class EngineJobsTests
     End Sub
 
     <Fact>
-    Public Sub APS3EngineRefusesASoundFileBeyondItsFourMegabytes()
-        ' A 3V O/G file (bit 5 of byte 34) of 8 MB and one byte counts as 16 MB; as text "16 MB" sorts
-        ' below the engine's "4 MB", so only the type check stops it.
+    Public Sub TheSoundFileIsCheckedAgainstTheEnginesTypeAndMemory()
+        ' A PS3 board refuses a 3V O/G file (bit 5 of byte 34) of 8 MB and one byte, which counts
+        ' as 16 MB, and an HO Steam file (bit 2 of byte 6431).
         Dim file As String = TempFile("big.melmeza")
         Dim sound(8 * 1024 * 1024) As Byte
         sound(34) = &H20
@@ -131,6 +131,32 @@ Public Class EngineJobsTests
         soundFile.ConvertFile(file)
         Assert.Equal("16 MB", soundFile.m_fileMemorySize)
         Assert.False(soundFile.CheckSoundFileCompatability("PS3"))
+        Dim steam(32 * 1024) As Byte
+        steam(6431) = &H4
+        IO.File.WriteAllBytes(file, steam)
+        soundFile.ConvertFile(file)
+        Assert.Equal("HO Steam", soundFile.m_fileEngineType)
+        Assert.False(soundFile.CheckSoundFileCompatability("PS3"))
+
+        ' A 16 MB engine takes a 4 MB file.
+        Using unit As New StandIn("type=4" & vbLf & "memory=16")
+            Settings.Default.ComPort = unit.PortName
+            Dim fits(2 * 1024 * 1024) As Byte
+            fits(34) = &H20
+            IO.File.WriteAllBytes(file, fits)
+            Dim form As New frmSendingSoundToEngine
+            form.dlgOpenSoundFile.FileName = file
+            Dim timer As Timer = CType(form.GetType.GetProperty("tmrStateMachine", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), Timer)
+            Dim driver As New FormDriver
+            ' Any box holds the state machine, which would open the file dialog after a refusal.
+            driver.Answer = Function(text, buttons)
+                                timer.Interval = Integer.MaxValue
+                                Return FormDriver.DefaultAnswer(text, buttons)
+                            End Function
+            Assert.True(driver.Run(Start(form, "LOAD_FILE_STATE"), 120, Function() driver.Messages.Any OrElse FormDriver.State(form) = "TRANSFER_MFG_DATA_STATE"))
+            Assert.Empty(driver.Messages)
+            form.Dispose()
+        End Using
     End Sub
 
     ''' <summary>Writes an S-record file: S0 with the tuple code, S2 records of 32 bytes from address start.</summary>
